@@ -1,0 +1,252 @@
+Imports Autodesk.AutoCAD.Interop.Common
+
+Module EzLandCoordtrans_Sub
+    Public sEzLand_TextCont As String
+    Public Sub EzLandCoordtrans_Main()
+
+        ' Attaches to a running AutoCAD instance.
+        AcadApp = GetObject(, "AutoCAD.Application")
+        Thisdrawing = AcadApp.ActiveDocument
+
+
+        sEzLand_TextCont = ""
+        Dim i As Boolean
+        i = True
+        ' The dialog reopens after each drawing until it is cancelled.
+        While i
+            Dim forma As New EzLandCoordtrans
+            Dim sdr As Windows.Forms.DialogResult
+            sdr = forma.ShowDialog
+            If sdr = Windows.Forms.DialogResult.Cancel Then
+                i = False
+            Else
+                If sEzLand_TextCont <> "" Then
+                    Dim strTmp As String
+                    strTmp = sEzLand_ChkBigFons(sEzLand_TextCont)
+                    If strTmp <> "" Then
+                        sEzLand_DrawSite(strTmp)
+                        Thisdrawing.Application.ZoomExtents()
+                    End If
+                End If
+            End If
+            forma = Nothing
+        End While
+
+        Thisdrawing = Nothing
+
+    End Sub
+    Private Function sEzLand_ChkBigFons(ByVal sS1 As String) As String
+        Dim tmpstr As String = ""
+        Dim rtnstr As String = ""
+        Dim chkbig As Boolean = False
+        Dim comcount, i, nAcode As Integer
+        comcount = 0
+        For i = 1 To Len(sS1)
+            Select Case Asc(Mid(sS1, i, 1))
+                Case 32, 44
+                    tmpstr = tmpstr & ","
+                    comcount = comcount + 1
+                ' Keep CR, because the drawing routine uses it as the end of each record.
+                Case 13
+                    '本行折線處理
+                    tmpstr = tmpstr & Mid(sS1, i, 1)
+                Case 10
+                    ' Keep the line only if it has exactly four fields and only digits, '.' or
+                    ' '-'. Each space or comma counts as a separator, so a double space rejects
+                    ' the line.
+                    If chkbig = False And comcount = 3 Then
+                        rtnstr = rtnstr & tmpstr & vbLf
+                    End If
+                    tmpstr = ""
+                    comcount = 0
+                    chkbig = False
+                Case 46
+                    tmpstr = tmpstr & "."
+                Case 45
+                    tmpstr = tmpstr & "-"
+                Case Else
+                    nAcode = Asc(Mid(sS1, i, 1))
+                    If (nAcode > 47) And (nAcode < 58) Then
+                        tmpstr = tmpstr & Mid(sS1, i, 1)
+                    Else
+                        chkbig = True
+                    End If
+            End Select
+        Next
+        If Len(tmpstr) > 0 Then
+            If chkbig = False And comcount = 3 Then
+                ' A last line with no LF still gets a CR, so its record is ended.
+                rtnstr = rtnstr & tmpstr & Chr(13)
+            End If
+        End If
+        sEzLand_ChkBigFons = rtnstr
+    End Function
+    Private Sub sEzLand_DrawSite(ByVal sS1 As String)
+
+        Dim i, TextSize, MU2, nC, nLastNC As Integer
+        Dim strTmp, strFr, strTmpX As String
+        Dim strFirX, strFirY, strSecX, strSecY As String
+        Dim nCoordX, nCoordY As Double
+        Dim chkgethead As Boolean
+        Dim nCoordBeginX, nCoordBeginY As Double
+        Dim nCnt As Integer
+        Dim oPILine As AcadText
+        Dim nTmp As Object
+        Dim ArrayBegin(2), ArrayP2(2), nLast(2), nMid(2), ArrayTmp(2) As Double
+        Dim chkLast As Boolean
+
+        ' USERI2 selects the coordinate multiplier: 1 gives 100, 2 gives 1000, 3 gives 1.
+        nTmp = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("useri2")
+        If nTmp = 1 Then
+            MU2 = 100
+        ElseIf nTmp = 2 Then
+            MU2 = 1000
+        ElseIf nTmp = 3 Then
+            MU2 = 1
+        End If
+        TextSize = CInt(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("textsize"))
+
+        nCnt = Len(sS1)
+        chkgethead = False
+        nLastNC = 0
+        strTmp = ""
+        chkLast = True
+        strFr = ""
+        nCoordBeginX = 0
+        nCoordBeginY = 0
+        nC = 0
+        strFirX = ""
+        strFirY = ""
+        strSecX = ""
+        strSecY = ""
+        For i = 1 To nCnt
+
+            If Asc(Mid(sS1, i, 1)) = 13 Then
+                chkgethead = True
+            End If
+
+            Select Case Asc(Mid(sS1, i, 1))
+                Case 44
+                    nLastNC = nLastNC + 1
+                    Select Case nLastNC
+                        Case 1
+                            strFirX = strTmp
+                            If strFr = "" Then
+                                strFr = strTmp
+                            End If
+                        Case 2
+                            strFirY = strTmp
+                        Case 3
+                            ' Only the drawn position is scaled. For example, 12.34 with USERI2=1
+                            ' is placed at 1234, while the label keeps "12.34".
+                            nCoordX = Val(strTmp) * MU2
+                            strSecX = strTmp
+                            nCoordBeginX = nCoordBeginX + nCoordX
+                    End Select
+                    strTmp = ""
+                Case 13
+                    nCoordY = Val(strTmp) * MU2
+                    strSecY = strTmp
+                    nCoordBeginY = nCoordBeginY + nCoordY
+                    chkgethead = True
+                    strTmp = ""
+                    nLastNC = 0
+                ' LF is ignored, because the preceding CR already ended the record.
+                Case 10
+                Case Else
+                    strTmp = strTmp & Mid(sS1, i, 1)
+            End Select
+
+            ' The fields are never cleared, so after the first record this fires on every CR.
+            If chkgethead = True And Len(strFirX) > 0 And Len(strFirY) > 0 And Len(strSecX) > 0 And Len(strSecY) > 0 Then
+
+                If strFr <> strFirX Then
+                    ' A new parcel number closes the previous parcel. The sums already include the
+                    ' current point, so it is subtracted before dividing by the previous parcel's
+                    ' count. For example, (0,0), (10,0) and (10,10), followed by (5,5), gives
+                    ' (25-5)/3 and (15-5)/3, which is (6.67, 3.33).
+                    ArrayTmp(0) = (nCoordBeginX - nCoordX) / nC
+                    ArrayTmp(1) = (nCoordBeginY - nCoordY) / nC
+                    oPILine = Thisdrawing.modelspace.AddText(strFr, ArrayTmp, TextSize)
+                    ' Restart the sums with the current point, which is the first point of the new
+                    ' parcel. nC becomes 1 just below.
+                    nCoordBeginX = nCoordX
+                    nCoordBeginY = nCoordY
+                    ' Join the previous parcel's last point (nMid) back to its first point (nLast)
+                    ' to close its boundary.
+                    gEz_NewLine(nMid, nLast, 0, "", "")
+                    chkLast = True
+                    strFr = strFirX
+                    nC = 0
+                End If
+
+                nC = nC + 1
+                ArrayBegin(0) = nCoordX
+                ArrayBegin(1) = nCoordY
+                ArrayBegin(2) = 0
+                oPILine = Thisdrawing.modelspace.AddText(strFirX, ArrayBegin, TextSize)
+                ' Labels stack downward 1.5 text heights apart: parcel number, point name, then
+                ' the raw "(X,Y)".
+                ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
+                oPILine = Thisdrawing.modelspace.AddText(strFirY, ArrayBegin, TextSize)
+                strTmpX = "(" & strSecX & "," & strSecY & ")"
+                ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
+                oPILine = Thisdrawing.modelspace.AddText(strTmpX, ArrayBegin, TextSize)
+                chkgethead = False
+                ' The first point of a parcel is only remembered. Each later point is joined to
+                ' the one before it.
+                If chkLast = True Then
+                    nMid(0) = nCoordX
+                    nMid(1) = nCoordY
+                    nMid(2) = 0
+                    nLast(0) = nCoordX
+                    nLast(1) = nCoordY
+                    nLast(2) = 0
+                    ArrayTmp(0) = nCoordX
+                    ArrayTmp(1) = nCoordY
+                    ArrayTmp(2) = 0
+                    chkLast = False
+                Else
+                    ArrayP2(0) = nCoordX
+                    ArrayP2(1) = nCoordY
+                    ArrayP2(2) = 0
+                    gEz_NewLine(nMid, ArrayP2, 0, "", "")
+                    nMid(0) = nCoordX
+                    nMid(1) = nCoordY
+                    nMid(2) = 0
+                    ArrayTmp(0) = (ArrayTmp(0) + nCoordX) / 2
+                    ArrayTmp(1) = (ArrayTmp(1) + nCoordY) / 2
+                End If
+            End If
+
+
+        Next
+
+        If Len(strFirX) > 0 And Len(strFirY) > 0 And Len(strSecX) > 0 And Len(strSecY) > 0 Then
+            ArrayBegin(0) = nCoordX
+            ArrayBegin(1) = nCoordY
+            ArrayBegin(2) = 0
+            oPILine = Thisdrawing.modelspace.AddText(strFirX, ArrayBegin, TextSize)
+            oPILine.Update()
+            ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
+            oPILine = Thisdrawing.modelspace.AddText(strFirY, ArrayBegin, TextSize)
+            oPILine.Update()
+            strTmpX = "(" & strSecX & "," & strSecY & ")"
+            ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
+            oPILine = Thisdrawing.modelspace.AddText(strTmpX, ArrayBegin, TextSize)
+            oPILine.Update()
+            chkgethead = False
+            ArrayP2(0) = nCoordX
+            ArrayP2(1) = nCoordY
+            ArrayP2(2) = 0
+            gEz_NewLine(nMid, ArrayP2, 0, "", "")
+            ' Close the final parcel back to its first point.
+            gEz_NewLine(nMid, nLast, 0, "", "")
+            ' The final parcel's sums hold only its own points, so no subtraction is needed.
+            ArrayTmp(0) = nCoordBeginX / nC
+            ArrayTmp(1) = nCoordBeginY / nC
+            oPILine = Thisdrawing.modelspace.AddText(strFr, ArrayTmp, TextSize)
+        End If
+
+    End Sub
+End Module
