@@ -959,7 +959,7 @@ Module EzCal_Sub
                 If (Acol.ObjectName = "AcDbRotatedDimension" Or Acol.ObjectName = "AcDbAlignedDimension") Then
                     iEntPos = iEntPos + 1
                     If Acol.TextOverride <> "" And Not (Val(Acol.TextOverride) = 0) Then
-                        strTmpD1 = Thisdrawing.Utility.RealToString(Acol.TextOverride * fUnitRate, AcUnits.acDecimal, iGDimDec)
+                        strTmpD1 = Thisdrawing.Utility.RealToString(Val(Acol.TextOverride) * fUnitRate, AcUnits.acDecimal, iGDimDec)
                     Else
                         strTmpD1 = Thisdrawing.Utility.RealToString(Acol.Measurement * fUnitRate, AcUnits.acDecimal, iGDimDec)
                     End If

@@ -430,6 +430,21 @@ Partial Public Class EzUserLib
    End Sub
 
    ''' <summary>
+   ''' Picks the layout with enough rows of category buttons for igEzUserLibTotCatNum.
+   ''' </summary>
+   Private Sub Layout_main()
+      If igEzUserLibTotCatNum <= 10 Then
+         Layout_10()
+      ElseIf igEzUserLibTotCatNum <= 20 Then
+         Layout_20()
+      ElseIf igEzUserLibTotCatNum <= 30 Then
+         Layout_30()
+      Else
+         Layout_40()
+      End If
+   End Sub
+
+   ''' <summary>
    ''' Layout for one row of category buttons. The picture boxes run down columns: 1 to 5 are the
    ''' first column, 6 to 10 the second, and so on for ten columns. So boxes 1, 6, 11 ... 46 share
    ''' the top row and 5, 10 ... 50 the fifth. The form height is not set here, so it keeps whatever

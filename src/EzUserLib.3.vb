@@ -6,6 +6,24 @@ Partial Public Class EzUserLib
     ''' which library file that box inserts.
     ''' </summary>
     Private Const iImage_Top_1Row As Integer = 38
+    Private Const iImage_Top_2Row As Integer = 70
+    Private Const iImage_Top_3Row As Integer = 102
+    Private Const iImage_Top_4Row As Integer = 132
+    Private Const iImage_Hight As Integer = 72
+    Private Const iPictureBoxHigh As Integer = 66
+    Private Const iButtonsVerGap As Integer = 6
+    ''' <summary>
+    ''' The form heights that fit the bottom row under two, three and four rows of category buttons.
+    ''' The designer's form, with four rows, is 561 high.
+    ''' </summary>
+    Private Const iEzUserLibHeigh_2 As Integer = 499
+    Private Const iEzUserLibHeigh_3 As Integer = 531
+    Private Const iEzUserLibHeigh_4 As Integer = 561
+
+    Private ReadOnly LPictureColor As Color = Color.White
+    Private ReadOnly LPictureColor_Black As Color = Color.Black
+    Private ReadOnly LButtonColor_Normal As Color = SystemColors.Control
+    Private ReadOnly LButtonColor_Active As Color = Color.LightSkyBlue
 
     ''' <summary>
     ''' Each double-click stores its slot on the current page. The file number is (page - 1) * 50 +
