@@ -36,13 +36,18 @@ Module Session
                     For Each f As Form In Application.OpenForms
                         If handled.Contains(f) OrElse Not f.Visible Then Continue For
                         handled.Add(f)
-                        Try
-                            If pending.Count > 0 AndAlso failure Is Nothing Then pending.Dequeue()(f)
-                            If f.DialogResult = DialogResult.None Then f.Close()
-                        Catch ex As Exception
-                            failure = ex
-                            f.Close()
-                        End Try
+                        ' Handled after this tick, so that a dialog the step opens gets its ticks.
+                        Dim stepFor = If(pending.Count > 0 AndAlso failure Is Nothing, pending.Dequeue(), Nothing)
+                        f.BeginInvoke(
+                            Sub()
+                                Try
+                                    If stepFor IsNot Nothing Then stepFor(f)
+                                    If f.DialogResult = DialogResult.None Then f.Close()
+                                Catch ex As Exception
+                                    failure = ex
+                                    f.Close()
+                                End Try
+                            End Sub)
                         Exit For
                     Next
                 End Sub
