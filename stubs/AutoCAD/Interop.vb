@@ -138,12 +138,11 @@ Namespace Autodesk.AutoCAD.Interop.Common
         End Sub
 
         ''' <summary>
-        ''' There is no renderer: the picture is a blank placeholder, written as PNG, which GDI+ reads
-        ''' whatever the extension.
+        ''' There is no renderer: the picture is a blank, transparent placeholder, written as PNG, which
+        ''' GDI+ reads whatever the extension.
         ''' </summary>
         Public Sub Export(FileName As String, Extension As String, SelectionSet As AcadSelectionSet)
             Using picture As New System.Drawing.Bitmap(90, 66)
-                System.Drawing.Graphics.FromImage(picture).Clear(System.Drawing.Color.White)
                 picture.Save(FileName & "." & Extension, System.Drawing.Imaging.ImageFormat.Png)
             End Using
         End Sub
