@@ -93,7 +93,6 @@ Namespace Autodesk.AutoCAD.Interop.Common
         Public ReadOnly Variables As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase) From {
             {"USERI2", CShort(0)}, {"TEXTSIZE", 2.5}, {"TILEMODE", CShort(1)}, {"CVPORT", CShort(2)},
             {"OSMODE", CShort(4133)}, {"LASTPOINT", New Double() {0, 0, 0}}, {"USERS5", ""}, {"CLAYER", "0"}}
-        Friend ReadOnly Blocks As New Dictionary(Of String, List(Of AcadEntity))(StringComparer.OrdinalIgnoreCase)
         Public Property FullName As String
 
         ''' <summary>A drawing read from FileName, or an empty one when it is Nothing or missing.</summary>
@@ -340,7 +339,8 @@ Namespace Autodesk.AutoCAD.Interop.Common
         ''' <summary>Reads the drawing file Name and inserts it as a block named after the file.</summary>
         Public Function InsertBlock(InsertionPoint As Object, Name As String, Xscale As Double, Yscale As Double, Zscale As Double, Rotation As Double, Optional Password As Object = Nothing) As AcadBlockReference
             If Not File.Exists(Name) Then Throw New FileNotFoundException(Name)
-            Doc.Blocks(Path.GetFileNameWithoutExtension(Name)) = New AcadDocument(Name).Entities
+            ' Read as AutoCAD reads it, so that a file that is no drawing fails here.
+            Dim definition As New AcadDocument(Name)
             Dim e = Add(Of AcadBlockReference)("insert", InsertionPoint)
             e.Name = Path.GetFileNameWithoutExtension(Name)
             e.ScaleFactor = Xscale

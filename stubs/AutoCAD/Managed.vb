@@ -150,9 +150,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Doc.Read(FileName)
         End Sub
 
-        ''' <summary>Copies the source drawing's entities into a block definition named BlockName.</summary>
+        ''' <summary>The block that the source drawing, read by ReadDwgFile, becomes; only its name is kept.</summary>
         Public Function Insert(BlockName As String, DataBase As Database, PreserveSourceDatabase As Boolean) As ObjectId
-            Doc.Blocks(BlockName) = New List(Of AcadEntity)(DataBase.Doc.Entities)
             Return New ObjectId With {.Target = BlockName}
         End Function
 
