@@ -134,7 +134,7 @@ Module EzCal_Sub
                 End Select
             End If
 
-            ED = Nothing
+            ED.Dispose()
 
         End While
 
@@ -412,9 +412,9 @@ Module EzCal_Sub
             strTmp1 = Mid(S1, 1, 1)
 
             Select Case strTmp1
-                Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9", "V"
-                    ' A leading number gets a '+' so every number has an operator in front and the
-                    ' two arrays stay aligned. A leading '-' already is one.
+                Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9", ".", "V"
+                    ' A leading number, .5 too, gets a '+' so every number has an operator in front
+                    ' and the two arrays stay aligned. A leading '-' already is one.
                     S1 = "+" & S1
                 Case Else
 
@@ -448,12 +448,13 @@ Module EzCal_Sub
                 strArr1(i2) = strTmp2
             End If
 
-            ' A single number is taken with its own sign, so for -6 strArr2(1) is '-' and the
-            ' result is -6.
+            ' A single number or Vn is taken with its own sign, so for -6 strArr2(1) is '-' and
+            ' the result is -6, and -(2+3) gives -5.
             If i2 = 1 Then
                 If Mid(strArr1(1), 1, 1) = "V" Then          '=V Variable
                     ' Vn reads the bracket value that EzCal_StrToVal stored in slot n.
                     Final_V = CDec(dEzCal_Tmp_Value(Val(Mid(strArr1(1), 2, Len(strArr1(1)) - 1))))
+                    If strArr2(1) = "-" Then Final_V = Final_V * -1
                 Else                                        'Single Num
                     Op1 = strArr2(1)
                     Select Case Op1
@@ -487,7 +488,8 @@ Module EzCal_Sub
                             strArr2(i1 - 1) = "+"
                         Case "/"
                             ' Decimal division throws on a zero divisor instead of giving
-                            ' infinity, and CDec throws on values beyond the Decimal range.
+                            ' infinity, and CDec throws on values beyond the Decimal range;
+                            ' EzCal_StrVal shows either as ERROR.
                             Num1(i1) = CDec(Num1(i1 - 1)) / CDec(Num1(i1))
                             strArr2(i1) = strArr2(i1 - 1)
                             Num1(i1 - 1) = 0.0#
@@ -1183,8 +1185,10 @@ Module EzCal_Sub
                     sSelReturn = Acol.TextString
                 Else
                     bSSLast = False
-                    If Acol.TextOverride <> "" Then
-                        sSelReturn = Thisdrawing.Utility.RealToString(Acol.TextOverride, AcUnits.acDecimal, iGDimDec)
+                    ' As in the area pickers, an override counts only when its leading number is
+                    ' not zero, so <> or plain words give the measurement.
+                    If Acol.TextOverride <> "" And Not (Val(Acol.TextOverride) = 0) Then
+                        sSelReturn = Thisdrawing.Utility.RealToString(Val(Acol.TextOverride), AcUnits.acDecimal, iGDimDec)
                     Else
                         ' Dimension values taken here are not scaled by USERI2, unlike in the area
                         ' pickers.
@@ -1350,7 +1354,11 @@ Module EzCal_Sub
                 End If
             End If
         Next iPos1
-        dCtl1 = EzCal_StrToVal(strTmp1)
+        Try
+            dCtl1 = EzCal_StrToVal(strTmp1)
+        Catch ex As ArithmeticException
+            dCtl1 = -987654321.123456
+        End Try
         If dCtl1 = -987654321.123456 Then
             EzCal_StrVal = "ERROR"
         Else

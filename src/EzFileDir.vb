@@ -134,7 +134,10 @@ Module EzFileDir
     Function bgEzFile_DelFile(sFile As String) As Boolean
         bgEzFile_DelFile = False
         Dim Finfo As New FileInfo(sFile)
-        If Finfo.Exists Then Finfo.Delete()
+        If Finfo.Exists Then
+            Finfo.Delete()
+            bgEzFile_DelFile = True
+        End If
     End Function
     ''' <summary>
     ''' 掠過設定(WCS)之路徑中所有檔案(含目錄)，將合於掠過字串條件之檔案名稱置於List中

@@ -29,7 +29,7 @@ Module EzLandCoordtrans_Sub
                     End If
                 End If
             End If
-            forma = Nothing
+            forma.Dispose()
         End While
 
         Thisdrawing = Nothing
@@ -83,7 +83,8 @@ Module EzLandCoordtrans_Sub
     End Function
     Private Sub sEzLand_DrawSite(ByVal sS1 As String)
 
-        Dim i, TextSize, MU2, nC, nLastNC As Integer
+        Dim i, MU2, nC, nLastNC As Integer
+        Dim TextSize As Double
         Dim strTmp, strFr, strTmpX As String
         Dim strFirX, strFirY, strSecX, strSecY As String
         Dim nCoordX, nCoordY As Double
@@ -95,7 +96,8 @@ Module EzLandCoordtrans_Sub
         Dim ArrayBegin(2), ArrayP2(2), nLast(2), nMid(2), ArrayTmp(2) As Double
         Dim chkLast As Boolean
 
-        ' USERI2 selects the coordinate multiplier: 1 gives 100, 2 gives 1000, 3 gives 1.
+        ' USERI2 selects the coordinate multiplier: 1 gives 100, 2 gives 1000, 3 gives 1, and
+        ' anything else 100, as EZCAL's unit rate takes anything else as 1.
         nTmp = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("useri2")
         If nTmp = 1 Then
             MU2 = 100
@@ -103,8 +105,10 @@ Module EzLandCoordtrans_Sub
             MU2 = 1000
         ElseIf nTmp = 3 Then
             MU2 = 1
+        Else
+            MU2 = 100
         End If
-        TextSize = CInt(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("textsize"))
+        TextSize = CDbl(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("textsize"))
 
         nCnt = Len(sS1)
         chkgethead = False
@@ -222,24 +226,8 @@ Module EzLandCoordtrans_Sub
 
         Next
 
+        ' Every kept record ends with a CR, so the loop has already drawn the last point.
         If Len(strFirX) > 0 And Len(strFirY) > 0 And Len(strSecX) > 0 And Len(strSecY) > 0 Then
-            ArrayBegin(0) = nCoordX
-            ArrayBegin(1) = nCoordY
-            ArrayBegin(2) = 0
-            oPILine = Thisdrawing.modelspace.AddText(strFirX, ArrayBegin, TextSize)
-            oPILine.Update()
-            ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
-            oPILine = Thisdrawing.modelspace.AddText(strFirY, ArrayBegin, TextSize)
-            oPILine.Update()
-            strTmpX = "(" & strSecX & "," & strSecY & ")"
-            ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
-            oPILine = Thisdrawing.modelspace.AddText(strTmpX, ArrayBegin, TextSize)
-            oPILine.Update()
-            chkgethead = False
-            ArrayP2(0) = nCoordX
-            ArrayP2(1) = nCoordY
-            ArrayP2(2) = 0
-            gEz_NewLine(nMid, ArrayP2, 0, "", "")
             ' Close the final parcel back to its first point.
             gEz_NewLine(nMid, nLast, 0, "", "")
             ' The final parcel's sums hold only its own points, so no subtraction is needed.

@@ -1,10 +1,6 @@
 Partial Public Class EzUserLib
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Equals 38, so PictureBox38 reports slot 38 like its neighbours; changing this value changes
-    ''' which library file that box inserts.
-    ''' </summary>
     Private Const iImage_Top_1Row As Integer = 38
     Private Const iImage_Top_2Row As Integer = 70
     Private Const iImage_Top_3Row As Integer = 102
@@ -676,7 +672,7 @@ Partial Public Class EzUserLib
     End Sub
 
     Private Sub PictureBox38_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox38.DoubleClick
-        igEzUserLibImage_Click_Now = iImage_Top_1Row
+        igEzUserLibImage_Click_Now = 38
         InsBlcok()
     End Sub
 
@@ -768,6 +764,7 @@ Partial Public Class EzUserLib
     Private Sub Button43_Click(sender As System.Object, e As System.EventArgs) Handles Button43.Click
         Dim aFm As New EzUserLibIncPic()
         aFm.ShowDialog()
+        aFm.Dispose()
     End Sub
 
     ''' <summary>

@@ -506,7 +506,7 @@ Partial Class EzUserLib
         Me.Button39.Location = New System.Drawing.Point(771, 100)
         Me.Button39.Name = "Button39"
         Me.Button39.Size = New System.Drawing.Size(90, 26)
-        Me.Button39.TabIndex = iImage_Top_1Row
+        Me.Button39.TabIndex = 38
         Me.Button39.Text = "Button39"
         Me.Button39.UseVisualStyleBackColor = True
         '

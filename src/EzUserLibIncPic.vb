@@ -23,4 +23,11 @@ Public Class EzUserLibIncPic
         End If
     End Sub
 
+    ''' <summary>
+    ''' Image.FromFile keeps the file open while the picture lives, so it is released on close.
+    ''' </summary>
+    Private Sub EzUserLibIncPic_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
+    End Sub
+
 End Class

@@ -64,7 +64,7 @@ Module EzUserLib_Sub
                         EzUserLib_InsBlock()
                 End Select
             End If
-            aFm2 = Nothing
+            aFm2.Dispose()
         Loop
 
         Thisdrawing = Nothing
@@ -242,6 +242,7 @@ Module EzUserLib_Sub
 
         ' The image is exported before the move, so the thumbnail shows the entities where the
         ' user drew them.
+        Err.Clear()
         Thisdrawing.Export(imgpath, "wmf", SS1)
 
         ' The selection is moved so the base point lands on the origin, which makes the origin the
@@ -255,13 +256,16 @@ Module EzUserLib_Sub
         For Each angent In SS1
             angent.Move(MaxP, BasePoint)
         Next
+        ' Errors are skipped above so that the drawing is restored; a failed write is shown here.
+        If Err.Number <> 0 Then MsgBox(imgpath & " 路徑無法製作檔案 !!")
 
         SS1 = Nothing
     End Sub
 
     ''' <summary>
-    ''' Blank lines and lines starting with # are skipped. The first 40 remaining lines fill
-    ''' categories 1 to 40, extra lines are ignored, and missing ones stay empty.
+    ''' Lines starting with # are skipped, and a blank line is an empty name, as
+    ''' EzUserLib_WriteCatName writes it. The first 40 remaining lines fill categories 1 to 40,
+    ''' extra lines are ignored, and missing ones stay empty.
     ''' </summary>
     Sub EzUserLib_ReadCatName()
         Dim dbBoxList As New System.Collections.Generic.List(Of String)
@@ -274,7 +278,7 @@ Module EzUserLib_Sub
 
         Dim aa As Integer = 0
         For Each temp_value In dbBoxList
-            If Len(temp_value) = 0 Or Mid(temp_value, 1, 1) = "#" Then
+            If Mid(temp_value, 1, 1) = "#" Then
             Else
                 aa = aa + 1
                 If aa < igEzUserLibMaxCatNum + 1 Then

@@ -90,7 +90,7 @@ Module EzUtility
             If bByCorner = True Then
                 Dim PU1 As Object = Thisdrawing.Utility.TranslateCoordinates(Pt, Autodesk.AutoCAD.Interop.Common.AcCoordinateSystem.acWorld, Autodesk.AutoCAD.Interop.Common.AcCoordinateSystem.acUCS, False)
                 On Error Resume Next
-                Pt1_ = Thisdrawing.Utility.GetCorner(Pt, sPromp)
+                Pt1_ = Thisdrawing.Utility.GetCorner(PU1, sPromp)
             Else
                 ' The base point is taken as WCS and converted to UCS for the prompt.
                 Dim PU1 As Object = Thisdrawing.Utility.TranslateCoordinates(Pt, Autodesk.AutoCAD.Interop.Common.AcCoordinateSystem.acWorld, Autodesk.AutoCAD.Interop.Common.AcCoordinateSystem.acUCS, False)

@@ -7,7 +7,8 @@ Public Class EzCalTests
                             "dimrotated 150 0" & vbLf &
                             "dimrotated 999 0 400cm" & vbLf &
                             "text 0,9,0 2.5 0 4" & vbLf &
-                            "dimaligned 300 0 300"
+                            "dimaligned 300 0 300" & vbLf &
+                            "dimrotated 180 0 <>"
 
     Public Sub New()
         Session.Load()
@@ -25,7 +26,7 @@ Public Class EzCalTests
     <Fact>
     Public Sub PickedTextsAndDimensionsFillTheFormula()
         Dim formula = "", result = ""
-        Run("EZCAL", Drawing, "1 2 3 7" & vbLf,
+        Run("EZCAL", Drawing, "1 2 3 7 8" & vbLf,
             Sub(f)
                 Options(f, True, True, True)
                 Click(f, "Button1")
@@ -35,9 +36,10 @@ Public Class EzCalTests
                 Click(f, "Button7")
                 result = Control(f, "TextBox2").Text
             End Sub)
-        ' The aligned dimension (7) is not taken; the right side of "=" keeps its number.
-        Assert.Equal("+12.5" & vbCrLf & "+7" & vbCrLf & "+250" & vbCrLf, formula)
-        Assert.Equal("269.50", result)
+        ' The aligned dimension (7) is not taken; the right side of "=" keeps its number; the
+        ' override <> gives the measurement.
+        Assert.Equal("+12.5" & vbCrLf & "+7" & vbCrLf & "+250" & vbCrLf & "+180" & vbCrLf, formula)
+        Assert.Equal("449.50", result)
     End Sub
 
     <Fact>
@@ -138,7 +140,7 @@ Public Class EzCalTests
 
     <Fact>
     Public Sub ExpressionRules()
-        Dim formulas = {"2+3*4", "(2+3)*4", "3x4", "8/2*3", "-6/3", "1,200+1", "3 m" & vbCrLf & "+2", "2(3)", "2*-3", "(2+3", "3*", ""}
+        Dim formulas = {"2+3*4", "(2+3)*4", "-(2+3)", ".5+1", "3x4", "8/2*3", "-6/3", "1,200+1", "3 m" & vbCrLf & "+2", "2(3)", "2*-3", "(2+3", "3*", "", "1/0"}
         Dim results As New List(Of String)
         Run("EZCAL", "", "",
             Sub(f)
@@ -148,6 +150,6 @@ Public Class EzCalTests
                     results.Add(Control(f, "TextBox2").Text)
                 Next
             End Sub)
-        Assert.Equal({"14.00", "20.00", "12.00", "12.00", "-2.00", "1201.00", "5.00", "ERROR", "ERROR", "ERROR", "ERROR", "ERROR"}, results)
+        Assert.Equal({"14.00", "20.00", "-5.00", "1.50", "12.00", "12.00", "-2.00", "1201.00", "5.00", "ERROR", "ERROR", "ERROR", "ERROR", "ERROR", "ERROR"}, results)
     End Sub
 End Class

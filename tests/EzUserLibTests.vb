@@ -11,7 +11,7 @@ Public Class EzUserLibTests
     Public Sub New()
         Session.Load("userlibpath=%DIR%/lib" & vbLf & "ezdatabase_path=%DIR%/db" & vbLf & "userlibtotcatnum=12" & vbLf &
                      "ezuserlib_layctr=1" & vbLf & "ezuserlib_inssca=2" & vbLf & "ezuserlib_02lay=WALL")
-        File.WriteAllText(Dir & "/db\ezuserlibcat.txt", "# 分類" & vbCrLf & vbCrLf & "門窗" & vbCrLf & "傢俱" & vbCrLf, Encoding.GetEncoding("BIG5"))
+        File.WriteAllText(Dir & "/db\ezuserlibcat.txt", "# 分類" & vbCrLf & "門窗" & vbCrLf & "傢俱" & vbCrLf, Encoding.GetEncoding("BIG5"))
         For Each name In {"usrlib01\ezu01-1", "usrlib01\ezu01-3", "usrlib02\ezu02-2", "usrlib02\ezu02-51"}
             Using picture As New Bitmap(8, 8)
                 picture.Save(Dir & "/lib\" & name & ".wmf", Imaging.ImageFormat.Png)
@@ -35,10 +35,8 @@ Public Class EzUserLibTests
     <Fact>
     Public Sub BrowsingShowsCategoriesPagesAndTheSelection()
         Dim seen As New List(Of String)
-        Dim look As Form = Nothing
         Run("EZUSERLIB", Drawing, "",
             Sub(f)
-                look = f
                 seen.Add(Shown(f))
                 Click(f, "Button2")
                 seen.Add(Shown(f))
@@ -59,13 +57,13 @@ Public Class EzUserLibTests
                 Assert.Equal({"0", "DOOR", "WALL"}, CType(Control(f, "ComboBox1"), ComboBox).Items.Cast(Of String)())
                 Assert.False(Control(f, "ComboBox1").Enabled)
                 Assert.Equal("2", Control(f, "TextBox2").Text)
+                Assert.Equal("門窗", Control(f, "Button1").Text)
             End Sub)
         Assert.Equal({"Ez 使用者資料庫 : 門窗        Page : 1        Block : 1|門窗|DOOR|P-P-",
                       "Ez 使用者資料庫 : 傢俱        Page : 1        Block : 1|傢俱|WALL|-P--",
                       "Ez 使用者資料庫 : 傢俱        Page : 2        Block : 51|傢俱|WALL|P---",
                       "Ez 使用者資料庫 : 傢俱        Page : 2        Block : 53|傢俱|WALL|P---",
                       "Ez 使用者資料庫 : 傢俱        Page : 1        Block : 3|傢俱|WALL|-P--"}, seen)
-        Assert.Equal("門窗", look.Controls.Find("Button1", True)(0).Text)
     End Sub
 
     <Fact>
@@ -93,6 +91,17 @@ Public Class EzUserLibTests
         Assert.Equal({"line 0,0,0 10,0,0 0 ByLayer 256", "text 5,2,0 2.5 0 A"}, File.ReadAllLines(Dir & "/lib\usrlib01\ezu01-5.dwg"))
         Assert.NotNull(Image.FromFile(Dir & "/lib\usrlib01\ezu01-5.wmf"))
         Assert.Equal("line 10,10,0 20,10,0 0 ByLayer 256", doc.Entities(0).ToString())
+        ' A block that cannot be written is reported, and the drawing is still restored.
+        Directory.CreateDirectory(Dir & "/lib\usrlib01\ezu01-6.dwg")
+        Dim message = ""
+        doc = Run("EZUSERLIB", Drawing, "1 2" & vbLf & "10,10" & vbLf,
+            Sub(f)
+                Raise(f, "PictureBox6", "OnClick")
+                Click(f, "Button46")
+            End Sub,
+            Sub(f) message = f.GetType().Name)
+        Assert.Equal("MessageBoxForm", message)
+        Assert.Equal("line 10,10,0 20,10,0 0 ByLayer 256", doc.Entities(0).ToString())
     End Sub
 
     <Fact>
@@ -107,21 +116,24 @@ Public Class EzUserLibTests
     <Fact>
     Public Sub RenamingACategoryRewritesTheCatalogue()
         Dim names As New List(Of String)
+        ' Category 4 is named behind the empty category 3, which must keep its place.
         Run("EZUSERLIB", "", "",
             Sub(f)
+                Click(f, "Button4")
                 Control(f, "TextBox1").Text = "衛浴"
                 Click(f, "Button44")
             End Sub,
             Sub(f)
-                names.Add(Control(f, "Button1").Text)
+                names.Add(Control(f, "Button3").Text)
+                names.Add(Control(f, "Button4").Text)
                 Control(f, "TextBox1").Text = ""
                 Click(f, "Button44")
             End Sub,
-            Sub(f) names.Add(Control(f, "Button1").Text))
-        Assert.Equal({"衛浴", "衛浴"}, names)
+            Sub(f) names.Add(Control(f, "Button4").Text))
+        Assert.Equal({"", "衛浴", "衛浴"}, names)
         Dim lines = File.ReadAllLines(Dir & "/db\ezuserlibcat.txt", Encoding.GetEncoding("BIG5"))
         Assert.Equal(40, lines.Length)
-        Assert.Equal({"衛浴", "傢俱", ""}, lines.Take(3))
+        Assert.Equal({"門窗", "傢俱", "", "衛浴", ""}, lines.Take(5))
     End Sub
 
     <Fact>
