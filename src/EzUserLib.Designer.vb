@@ -826,7 +826,7 @@ Partial Class EzUserLib
         Me.PictureBox31.Name = "PictureBox31"
         Me.PictureBox31.Size = New System.Drawing.Size(90, 66)
         Me.PictureBox31.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
-        Me.PictureBox31.TabIndex = iImage_Top_2Row
+        Me.PictureBox31.TabIndex = 70
         Me.PictureBox31.TabStop = False
         '
         'PictureBox32
@@ -846,7 +846,7 @@ Partial Class EzUserLib
         Me.PictureBox33.Name = "PictureBox33"
         Me.PictureBox33.Size = New System.Drawing.Size(90, 66)
         Me.PictureBox33.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
-        Me.PictureBox33.TabIndex = iImage_Hight
+        Me.PictureBox33.TabIndex = 72
         Me.PictureBox33.TabStop = False
         '
         'PictureBox34

@@ -5,7 +5,6 @@ Partial Public Class EzUserLib
     Private Const iImage_Top_2Row As Integer = 70
     Private Const iImage_Top_3Row As Integer = 102
     Private Const iImage_Top_4Row As Integer = 132
-    Private Const iImage_Hight As Integer = 72
     Private Const iPictureBoxHigh As Integer = 66
     Private Const iButtonsVerGap As Integer = 6
     ''' <summary>
