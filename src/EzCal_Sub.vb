@@ -91,7 +91,7 @@ Module EzCal_Sub
                         '長短邊尺寸 
                         sSLast = Nothing
                         bEzCal_ReCal = True
-                        sSelReturn = EzCal_SelRegDim()
+                        sSelReturn = EzCal_SelRectDim()
                         ' A formula picked while the text already has content is joined with '+',
                         ' so the areas add up.
                         If sSelReturn <> "" Then
@@ -102,12 +102,11 @@ Module EzCal_Sub
                             End If
                         End If
 
-                    Case 5      '更新梯型尺寸 
-                        '梯型尺寸 
+                    Case 5      '更新三角形尺寸 
+                        '三角形尺寸 
                         sSLast = Nothing
                         bEzCal_ReCal = True
-                        ' EzCal_SelTrangleDim builds base times height over two.
-                        sSelReturn = EzCal_SelTrangleDim()
+                        sSelReturn = EzCal_SelTriangleDim()
                         If sSelReturn <> "" Then
                             If sEzCal_TextCont = "" Then
                                 sEzCal_SelectTextCont = sSelReturn
@@ -116,13 +115,11 @@ Module EzCal_Sub
                             End If
                         End If
 
-                    Case 6      '更新三角形尺寸 
-                        '三角形尺寸 
+                    Case 6      '更新梯型尺寸 
+                        '梯型尺寸 
                         sSLast = Nothing
                         bEzCal_ReCal = True
-                        ' EzCal_SelTshapeDim builds the sum of the two bases times height over
-                        ' two.
-                        sSelReturn = EzCal_SelTshapeDim()
+                        sSelReturn = EzCal_SelTrapezoidDim()
                         If sSelReturn <> "" Then
                             If sEzCal_TextCont = "" Then
                                 sEzCal_SelectTextCont = sSelReturn
@@ -517,9 +514,9 @@ Module EzCal_Sub
     ''' picks. First base 3 and 1, second base 5 and height 4 give ((3+1)+5)*4/2. A stage that
     ''' yields no dimension or text returns an empty string.
     ''' </summary>
-    Private Function EzCal_SelTshapeDim() As String
+    Private Function EzCal_SelTrapezoidDim() As String
         Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        EzCal_SelTshapeDim = ""
+        EzCal_SelTrapezoidDim = ""
 
 
         Dim Acol As AcadEntity
@@ -569,7 +566,7 @@ Module EzCal_Sub
         strTmpD1 = ""
         strTmpD2 = ""
         strTmpD3 = ""
-        EzCal_SelTshapeDim = ""
+        EzCal_SelTrapezoidDim = ""
 
         iEntTot1 = 0
         iEntTot2 = 0
@@ -705,9 +702,9 @@ Module EzCal_Sub
                         Else
                             strTotV1 = strTotV1 & "*(" & strTmp1 & ")/2"
                         End If
-                        EzCal_SelTshapeDim = strTotV1
+                        EzCal_SelTrapezoidDim = strTotV1
                     Else
-                        EzCal_SelTshapeDim = ""
+                        EzCal_SelTrapezoidDim = ""
                     End If
 
                 End If
@@ -722,9 +719,9 @@ Module EzCal_Sub
 
     ''' <summary>
     ''' Asks for base and height picks and returns base times height over two. Bases 3 and 2 with
-    ''' height 4 give (3+2)*4/2. Picks are read as in EzCal_SelTshapeDim.
+    ''' height 4 give (3+2)*4/2. Picks are read as in EzCal_SelTrapezoidDim.
     ''' </summary>
-    Private Function EzCal_SelTrangleDim() As String
+    Private Function EzCal_SelTriangleDim() As String
         Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
 
@@ -767,7 +764,7 @@ Module EzCal_Sub
         strTmpD1 = ""
         strTmpD2 = ""
         strTmpD3 = ""
-        EzCal_SelTrangleDim = ""
+        EzCal_SelTriangleDim = ""
 
         iEntTot1 = 0
         iEntTot2 = 0
@@ -854,10 +851,10 @@ Module EzCal_Sub
                         strTotV1 = strTotV1 & "*(" & strTmpD3 & ")/2"
 
                     End If
-                    EzCal_SelTrangleDim = strTotV1
+                    EzCal_SelTriangleDim = strTotV1
 
                 Else
-                    EzCal_SelTrangleDim = ""
+                    EzCal_SelTriangleDim = ""
                 End If
             End If
 
@@ -868,9 +865,9 @@ Module EzCal_Sub
     End Function
 
     ''' <summary>
-    ''' Works like EzCal_SelTrangleDim without the /2, so bases 3 and 2 with height 4 give (3+2)*4.
+    ''' Works like EzCal_SelTriangleDim without the /2, so bases 3 and 2 with height 4 give (3+2)*4.
     ''' </summary>
-    Private Function EzCal_SelRegDim() As String
+    Private Function EzCal_SelRectDim() As String
 
         Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
 
@@ -914,7 +911,7 @@ Module EzCal_Sub
         strTmpD1 = ""
         strTmpD2 = ""
         strTmpD3 = ""
-        EzCal_SelRegDim = ""
+        EzCal_SelRectDim = ""
 
         iEntTot1 = 0
         iEntTot2 = 0
@@ -1001,10 +998,10 @@ Module EzCal_Sub
 
 
                     End If
-                    EzCal_SelRegDim = strTotV1
+                    EzCal_SelRectDim = strTotV1
 
                 Else
-                    EzCal_SelRegDim = ""
+                    EzCal_SelRectDim = ""
                 End If
             End If
         End If

@@ -91,15 +91,15 @@ Module EzDrawObj
             End If
             ' An unknown colour falls back to ByLayer, but an unknown layer or line type leaves
             ' the line's default unchanged.
-            If bgEz_ColorExit(iColor) Then
+            If bgEz_ColorExist(iColor) Then
                 myLine.color = iColor
             Else
                 myLine.color = ACAD_COLOR.acByLayer
             End If
-            If bgEz_LayerExit(sLa) Then
+            If bgEz_LayerExist(sLa) Then
                 myLine.Layer = sLa
             End If
-            If bgEz_LineTypeExit(sLt) Then
+            If bgEz_LineTypeExist(sLt) Then
                 myLine.Linetype = sLt
             End If
             myLine.Update()
@@ -127,17 +127,17 @@ Module EzDrawObj
             ' Here zero or a negative colour means ByLayer, a positive unknown colour keeps the
             ' default, and empty layer or line type names skip the check.
             If iColor > 0 Then
-                bReturn = bgEz_ColorExit(iColor)
+                bReturn = bgEz_ColorExist(iColor)
                 If bReturn Then myLine.color = iColor
             Else
                 myLine.color = ACAD_COLOR.acByLayer
             End If
             If sLa <> "" Then
-                bReturn = bgEz_LayerExit(sLa)
+                bReturn = bgEz_LayerExist(sLa)
                 If bReturn Then myLine.Layer = sLa
             End If
             If sLt <> "" Then
-                bReturn = bgEz_LineTypeExit(sLt)
+                bReturn = bgEz_LineTypeExist(sLt)
                 If bReturn Then myLine.Linetype = sLt
             End If
             myLine.Update()

@@ -483,142 +483,142 @@ Partial Public Class EzUserLib
 
     Private Sub PictureBox1_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox1.DoubleClick
         igEzUserLibImage_Click_Now = 1
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox2_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox2.DoubleClick
         igEzUserLibImage_Click_Now = 2
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox3_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox3.DoubleClick
         igEzUserLibImage_Click_Now = 3
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox4_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox4.DoubleClick
         igEzUserLibImage_Click_Now = 4
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox5_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox5.DoubleClick
         igEzUserLibImage_Click_Now = 5
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox6_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox6.DoubleClick
         igEzUserLibImage_Click_Now = 6
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox7_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox7.DoubleClick
         igEzUserLibImage_Click_Now = 7
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox8_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox8.DoubleClick
         igEzUserLibImage_Click_Now = 8
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox9_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox9.DoubleClick
         igEzUserLibImage_Click_Now = 9
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox10_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox10.DoubleClick
         igEzUserLibImage_Click_Now = 10
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox11_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox11.DoubleClick
         igEzUserLibImage_Click_Now = 11
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox12_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox12.DoubleClick
         igEzUserLibImage_Click_Now = 12
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox13_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox13.DoubleClick
         igEzUserLibImage_Click_Now = 13
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox14_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox14.DoubleClick
         igEzUserLibImage_Click_Now = 14
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox15_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox15.DoubleClick
         igEzUserLibImage_Click_Now = 15
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox16_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox16.DoubleClick
         igEzUserLibImage_Click_Now = 16
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox17_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox17.DoubleClick
         igEzUserLibImage_Click_Now = 17
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox18_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox18.DoubleClick
         igEzUserLibImage_Click_Now = 18
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox19_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox19.DoubleClick
         igEzUserLibImage_Click_Now = 19
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox20_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox20.DoubleClick
         igEzUserLibImage_Click_Now = 20
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox21_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox21.DoubleClick
         igEzUserLibImage_Click_Now = 21
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox22_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox22.DoubleClick
         igEzUserLibImage_Click_Now = 22
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox23_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox23.DoubleClick
         igEzUserLibImage_Click_Now = 23
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox24_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox24.DoubleClick
         igEzUserLibImage_Click_Now = 24
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox25_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox25.DoubleClick
         igEzUserLibImage_Click_Now = 25
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox26_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox26.DoubleClick
         igEzUserLibImage_Click_Now = 26
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox27_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox27.DoubleClick
         igEzUserLibImage_Click_Now = 27
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox28_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox28.DoubleClick
         igEzUserLibImage_Click_Now = 28
-        InsBlcok()
+        InsBlock()
     End Sub
 
     ''' <summary>
@@ -627,112 +627,112 @@ Partial Public Class EzUserLib
     ''' </summary>
     Private Sub PictureBox29_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox29.DoubleClick
         igEzUserLibImage_Click_Now = 29
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox30_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox30.DoubleClick
         igEzUserLibImage_Click_Now = 30
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox31_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox31.DoubleClick
         igEzUserLibImage_Click_Now = 31
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox32_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox32.DoubleClick
         igEzUserLibImage_Click_Now = 32
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox33_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox33.DoubleClick
         igEzUserLibImage_Click_Now = 33
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox34_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox34.DoubleClick
         igEzUserLibImage_Click_Now = 34
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox35_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox35.DoubleClick
         igEzUserLibImage_Click_Now = 35
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox36_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox36.DoubleClick
         igEzUserLibImage_Click_Now = 36
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox37_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox37.DoubleClick
         igEzUserLibImage_Click_Now = 37
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox38_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox38.DoubleClick
         igEzUserLibImage_Click_Now = 38
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox39_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox39.DoubleClick
         igEzUserLibImage_Click_Now = 39
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox40_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox40.DoubleClick
         igEzUserLibImage_Click_Now = 40
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox41_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox41.DoubleClick
         igEzUserLibImage_Click_Now = 41
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox42_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox42.DoubleClick
         igEzUserLibImage_Click_Now = 42
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox43_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox43.DoubleClick
         igEzUserLibImage_Click_Now = 43
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox44_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox44.DoubleClick
         igEzUserLibImage_Click_Now = 44
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox45_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox45.DoubleClick
         igEzUserLibImage_Click_Now = 45
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox46_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox46.DoubleClick
         igEzUserLibImage_Click_Now = 46
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox47_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox47.DoubleClick
         igEzUserLibImage_Click_Now = 47
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox48_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox48.DoubleClick
         igEzUserLibImage_Click_Now = 48
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox49_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox49.DoubleClick
         igEzUserLibImage_Click_Now = 49
-        InsBlcok()
+        InsBlock()
     End Sub
 
     Private Sub PictureBox50_DoubleClick(sender As System.Object, e As System.EventArgs) Handles PictureBox50.DoubleClick
         igEzUserLibImage_Click_Now = 50
-        InsBlcok()
+        InsBlock()
     End Sub
 
     ''' <summary>
@@ -814,7 +814,7 @@ Partial Public Class EzUserLib
     ''' The caller must set igEzUserLibImage_Click_Now first. The insert reads that slot only after
     ''' this form has closed.
     ''' </summary>
-    Private Sub InsBlcok()
+    Private Sub InsBlock()
         sgEzUserLibInsLayer = ComboBox1.Text
         If Val(TextBox2.Text) >= 0 Then
             igEzUserLibInsSca = CInt(Val(TextBox2.Text))

@@ -18,11 +18,11 @@ Module EzUtility
     ''' <summary>
     ''' Layer names are matched case-insensitively, so "Wall" finds a layer named "WALL".
     ''' </summary>
-    Public Function bgEz_LayerExit(ByVal La As String) As Boolean
-        bgEz_LayerExit = False
+    Public Function bgEz_LayerExist(ByVal La As String) As Boolean
+        bgEz_LayerExist = False
         For Each Ly In Thisdrawing.Layers
             If UCase(Ly.Name) = UCase(La) Then
-                bgEz_LayerExit = True
+                bgEz_LayerExist = True
                 Exit For
             End If
         Next
@@ -30,18 +30,18 @@ Module EzUtility
     ''' <summary>
     ''' Only colour numbers 1 through 256 count as valid; 0 and anything above 256 return False.
     ''' </summary>
-    Public Function bgEz_ColorExit(ByVal iCol As Integer) As Boolean
+    Public Function bgEz_ColorExist(ByVal iCol As Integer) As Boolean
         If iCol > 0 And iCol < 257 Then
-            bgEz_ColorExit = True
+            bgEz_ColorExist = True
         Else
-            bgEz_ColorExit = False
+            bgEz_ColorExist = False
         End If
     End Function
-    Public Function bgEz_LineTypeExit(ByVal LT As String) As Boolean
-        bgEz_LineTypeExit = False
+    Public Function bgEz_LineTypeExist(ByVal LT As String) As Boolean
+        bgEz_LineTypeExist = False
         For Each Ly In Thisdrawing.Linetypes
             If UCase(Ly.Name) = UCase(LT) Then
-                bgEz_LineTypeExit = True
+                bgEz_LineTypeExist = True
                 Exit For
             End If
         Next
@@ -128,7 +128,7 @@ Module EzUtility
         End If
     End Function
     ''' <summary>
-    ''' Same case-insensitive test as bgEz_LayerExit, but it reads the active document through the
+    ''' Same case-insensitive test as bgEz_LayerExist, but it reads the active document through the
     ''' managed API and does not need Thisdrawing.
     ''' </summary>
     Public Function vgEz_LayerIsExist(ByVal sLayName As String) As Boolean
