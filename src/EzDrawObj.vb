@@ -78,7 +78,7 @@ Module EzDrawObj
     ''' <param name="sLa">layer</param>
     Sub gEz_NewLine(P1 As Object, P2 As Object, iColor As Integer, sLt As String, sLa As String)
         ' Points closer than 1e-10 by dgEz_2PDis draw nothing.
-        If dgEz_2PDis(P1, P2) < 0.0000000001 Then Exit Sub
+        If dgEz_2PDis(P1, P2) < dgEz_Zero Then Exit Sub
         ' The COM AddLine takes Double arrays; points of any other type are silently skipped.
         If TypeName(P1) = "Double()" And TypeName(P2) = "Double()" Then
             Dim myLine As AcadLine
@@ -115,7 +115,7 @@ Module EzDrawObj
     ''' <param name="sLt">line type</param>
     ''' <param name="sLa">layer</param>
     Sub gEz_NewLine_old(P1 As Object, P2 As Object, iColor As Integer, sLt As String, sLa As String)
-        If dgEz_2PDis(P1, P2) < 0.0000000001 Then Exit Sub
+        If dgEz_2PDis(P1, P2) < dgEz_Zero Then Exit Sub
         If TypeName(P1) = "Double()" And TypeName(P2) = "Double()" Then
             Dim myLine As AcadLine
             If Application.GetSystemVariable("tilemode") = 1 Then

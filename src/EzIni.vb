@@ -122,8 +122,8 @@ Case "userlibpath"
 Case "userlibtotcatnum"
     ' Clamped to 0..40: "55" gives 40, and "-3" or a non-numeric value gives 0.
     If Val(S2) > 0 Then  '目錄數 <=0 時設為 0
-        If Val(S2) > 40 Then        'igEzUserLibTotCatNum 是目錄的總數量,上限 40
-            igEzUserLibTotCatNum = 40
+        If Val(S2) > igEzUserLibMaxCatNum Then        'igEzUserLibTotCatNum 是目錄的總數量,上限 40
+            igEzUserLibTotCatNum = igEzUserLibMaxCatNum
         Else
             igEzUserLibTotCatNum = Val(S2)
         End If

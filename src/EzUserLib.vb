@@ -326,7 +326,7 @@ MOD_MODE:
     Private Sub Write_Title()
         Me.Text = "Ez 使用者資料庫 : " & sgEzUserLibCatName(igEzUserLibCurCatNum) & _
                   "        Page : " & igEzUserLibCurPage & _
-                  "        Block : " & ((igEzUserLibCurPage - 1) * 50) + (igEzUserLibImage_Click_Now)
+                  "        Block : " & ((igEzUserLibCurPage - 1) * iImageFunNum) + (igEzUserLibImage_Click_Now)
     End Sub
 
     ''' <summary>

@@ -16,7 +16,7 @@ Public Class EzUserLibIncPic
 
         ' This uses the same numbering as insertion, so page 1, slot 7 loads ezuNN-7.wmf. If the
         ' file is missing, the picture stays empty.
-        imgpathwmf = imgpath & CStr((igEzUserLibCurPage - 1) * 50 + igEzUserLibImage_Click_Now) & ".wmf"
+        imgpathwmf = imgpath & CStr((igEzUserLibCurPage - 1) * iImageFunNum + igEzUserLibImage_Click_Now) & ".wmf"
 
         If bgEzFile_FileExist(imgpathwmf) Then
             PictureBox1.Image = System.Drawing.Image.FromFile(imgpathwmf)

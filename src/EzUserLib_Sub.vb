@@ -79,10 +79,10 @@ Module EzUserLib_Sub
         ' usrlib03\ezu03-55.dwg, and category 12 gives usrlib12\ezu12-55.dwg.
         If igEzUserLibCurCatNum < 10 Then
             DicPath = sgEzUserLibPath & "\usrlib0" & CStr(igEzUserLibCurCatNum) & "\ezu0" & CStr(igEzUserLibCurCatNum) _
-                & "-" & CStr((igEzUserLibCurPage - 1) * 50 + igEzUserLibImage_Click_Now)
+                & "-" & CStr((igEzUserLibCurPage - 1) * iImageFunNum + igEzUserLibImage_Click_Now)
         Else
             DicPath = sgEzUserLibPath & "\usrlib" & CStr(igEzUserLibCurCatNum) & "\ezu" & CStr(igEzUserLibCurCatNum) _
-                & "-" & CStr((igEzUserLibCurPage - 1) * 50 + igEzUserLibImage_Click_Now)
+                & "-" & CStr((igEzUserLibCurPage - 1) * iImageFunNum + igEzUserLibImage_Click_Now)
         End If
         DicPath = DicPath & ".dwg"
 
@@ -234,10 +234,10 @@ Module EzUserLib_Sub
         Dim imgpath As String
         If igEzUserLibCurCatNum < 10 Then
             imgpath = sgEzUserLibPath & "\usrlib0" & CStr(igEzUserLibCurCatNum) & "\ezu0" & CStr(igEzUserLibCurCatNum) _
-                & "-" & CStr((igEzUserLibCurPage - 1) * 50 + igEzUserLibImage_Click_Now)
+                & "-" & CStr((igEzUserLibCurPage - 1) * iImageFunNum + igEzUserLibImage_Click_Now)
         Else
             imgpath = sgEzUserLibPath & "\usrlib" & CStr(igEzUserLibCurCatNum) & "\ezu" & CStr(igEzUserLibCurCatNum) _
-                & "-" & CStr((igEzUserLibCurPage - 1) * 50 + igEzUserLibImage_Click_Now)
+                & "-" & CStr((igEzUserLibCurPage - 1) * iImageFunNum + igEzUserLibImage_Click_Now)
         End If
 
         ' The image is exported before the move, so the thumbnail shows the entities where the

@@ -56,7 +56,7 @@ Module EzUtility
         dV = Ps(1) - Pe(1)
         dgEz_2PDis = Math.Sqrt(Math.Sqrt(dH ^ 2 + dV ^ 2) ^ 2 + dS ^ 2)
         ' Results under 1e-10 are snapped to 0 so callers can test coincident points by equality.
-        If dgEz_2PDis < 0.0000000001 Then dgEz_2PDis = 0
+        If dgEz_2PDis < dgEz_Zero Then dgEz_2PDis = 0
     End Function
     Public Function dgEz_2PDis_3D(ByVal Ps, ByVal Pe) As Double
         Dim dH, dV, dS As Double
@@ -64,7 +64,7 @@ Module EzUtility
         dV = Ps(1) - Pe(1)
         dS = Ps(2) - Pe(2)
         dgEz_2PDis_3D = Math.Sqrt(Math.Sqrt(dH ^ 2 + dV ^ 2) ^ 2 + dS ^ 2)
-        If dgEz_2PDis_3D < 0.0000000001 Then dgEz_2PDis_3D = 0
+        If dgEz_2PDis_3D < dgEz_Zero Then dgEz_2PDis_3D = 0
     End Function
     ''' <summary>
     ''' Returns a point array, a typed keyword string, "ENTER" for empty input, or "ESC". When
