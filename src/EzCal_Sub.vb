@@ -45,8 +45,7 @@ Module EzCal_Sub
     ''' </summary>
     Public Sub EzCal_Main()
         Dim bLoop As Boolean
-        Dim ED As EzCal
-        Dim dr As DialogResult
+        Dim aFm As EzCal
         Dim sSelReturn As String
 
         ' Attaches to the running AutoCAD through COM. GetObject with no path fails when none is
@@ -64,10 +63,9 @@ Module EzCal_Sub
             ' Reset before each showing, so a pass with no recognised action does nothing instead
             ' of repeating the last one.
             iEzCal_RtNum = 0
-            ED = New EzCal
-            dr = ED.ShowDialog
+            aFm = New EzCal
 
-            If dr = System.Windows.Forms.DialogResult.Cancel Then
+            If aFm.ShowDialog = DialogResult.Cancel Then
                 bLoop = False
 
             Else
@@ -131,7 +129,7 @@ Module EzCal_Sub
                 End Select
             End If
 
-            ED.Dispose()
+            aFm.Dispose()
 
         End While
 
@@ -145,7 +143,6 @@ Module EzCal_Sub
     ''' </summary>
     Public Function EzCal_StrToVal(ByVal S1 As String) As Double
         Dim S2 As String
-        Dim strChk As String
         Dim bHvBraket As Boolean
         Dim iPos, iLen, j1, j2, i1 As Integer
 
@@ -155,24 +152,18 @@ Module EzCal_Sub
             If Mid(S1, i1, 1) = "x" Or Mid(S1, i1, 1) = "X" Then S2 = S2 + "*" Else S2 = S2 + Mid(S1, i1, 1)
         Next i1
         S1 = S2
-        S2 = "Error"
 
         ' Chk1 to Chk4 each return True on a problem, and each runs only while all earlier ones
-        ' passed, so strChk holds at most one digit.
+        ' passed.
         bHvBraket = EzCal_Chk1(S1)
-        strChk = ""
-        If bHvBraket Then strChk = "1"
         If bHvBraket = False Then
             bHvBraket = EzCal_Chk2(S1)
-            If bHvBraket Then strChk = strChk + "2"
         End If
         If bHvBraket = False Then
             bHvBraket = EzCal_Chk3(S1)
-            If bHvBraket Then strChk = strChk + "3"
         End If
         If bHvBraket = False Then
             bHvBraket = EzCal_Chk4(S1)
-            If bHvBraket Then strChk = strChk + "4"
         End If
 
         If bHvBraket = False Then
@@ -209,7 +200,6 @@ Module EzCal_Sub
                 strTmp1 = Mid(S1, j1 + 1, j2 - j1 - 1)
                 iPos = iPos + 1
                 dEzCal_Tmp_Value(iPos) = EzCal_cal1(strTmp1)
-                S2 = Str(dEzCal_Tmp_Value(iPos))
                 ' The pair is replaced by Vn, whose value sits in slot n. For (2+3)*4 the string
                 ' becomes V1*4 with slot 1 = 5, giving 20. Each pair uses one slot, so at most 100
                 ' pairs fit.
@@ -523,7 +513,6 @@ Module EzCal_Sub
         Dim strTmp1 As String
         Dim strTmpD1, strTmpD2, strTmpD3 As String
         Dim iEntPos, iEntTot1, iEntTot2, iEntTot3 As Integer
-        Dim bSSLast As Boolean
         Dim dSaveTextValue As Double
         Dim strTotV1 As String
         Dim fUnitRate As Single
@@ -545,7 +534,6 @@ Module EzCal_Sub
         ' the cleared set empty, and the function returns an empty string.
         On Error Resume Next
 
-        bSSLast = True
         ' SelectionSets.Add fails on a name already in use, so any earlier ss1 is deleted first.
         ' Setting iEntPos to Count ends the loop once it is found.
         For iEntPos = 0 To Thisdrawing.SelectionSets.Count - 1
@@ -556,7 +544,7 @@ Module EzCal_Sub
             End If
         Next
 
-        If bSSLast Then sSLast = Thisdrawing.SelectionSets.Add("ss1")
+        sSLast = Thisdrawing.SelectionSets.Add("ss1")
         sSLast.Clear()
 
         ed.WriteMessage(vbLf & "梯形第一底邊尺寸線(可複選)")
@@ -728,7 +716,6 @@ Module EzCal_Sub
         Dim Acol As AcadEntity
         Dim strTmpD1, strTmpD2, strTmpD3 As String
         Dim iEntPos, iEntTot1, iEntTot2 As Integer
-        Dim bSSLast As Boolean
         Dim dSaveTextValue As Double
         Dim strTotV1 As String
         Dim fUnitRate As Single
@@ -745,7 +732,6 @@ Module EzCal_Sub
         End Select
         On Error Resume Next
 
-        bSSLast = True                                        '選取上一次選取物件
         For iEntPos = 0 To Thisdrawing.SelectionSets.Count - 1
             If Thisdrawing.SelectionSets.Item(iEntPos).Name = "ss1" Then
                 sSLast = Thisdrawing.SelectionSets.Item(iEntPos)
@@ -754,7 +740,7 @@ Module EzCal_Sub
             End If
         Next
 
-        If bSSLast Then sSLast = Thisdrawing.SelectionSets.Add("ss1")
+        sSLast = Thisdrawing.SelectionSets.Add("ss1")
         sSLast.Clear()
         ed.WriteMessage(vbLf & "三角形底邊尺寸線(可複選)")
 
@@ -875,7 +861,6 @@ Module EzCal_Sub
         Dim Acol As AcadEntity
         Dim strTmpD1, strTmpD2, strTmpD3 As String
         Dim iEntPos, iEntTot1, iEntTot2 As Integer
-        Dim bSSLast As Boolean
         Dim dSaveTextValue As Double
         Dim strTotV1 As String
         Dim fUnitRate As Single
@@ -892,7 +877,6 @@ Module EzCal_Sub
         End Select
         On Error Resume Next
 
-        bSSLast = True
         For iEntPos = 0 To Thisdrawing.SelectionSets.Count - 1
             If Thisdrawing.SelectionSets.Item(iEntPos).Name = "ss1" Then
                 sSLast = Thisdrawing.SelectionSets.Item(iEntPos)
@@ -901,7 +885,7 @@ Module EzCal_Sub
             End If
         Next
 
-        If bSSLast Then sSLast = Thisdrawing.SelectionSets.Add("ss1")
+        sSLast = Thisdrawing.SelectionSets.Add("ss1")
         sSLast.Clear()
 
         ed.WriteMessage(vbLf & "矩形底邊尺寸線(可複選)")
@@ -1021,13 +1005,11 @@ Module EzCal_Sub
         Dim i1 As Integer
         Dim bFlag7 As Boolean
         Dim Acol As AcadEntity
-        Dim iPos1, iPos2, iPos3 As Integer
-        Dim dTextValue(2) As Double
+        Dim iPos2, iPos3 As Integer
         Dim strTmp1 As String
 
         If TypeName(sSLast) <> "Nothing" And sEzCal_TextCont <> "" Then
 
-            iPos1 = Len(sEzCal_TextCont)
             iPos2 = 0
             For Each Acol In sSLast
                 iPos2 = iPos2 + 1
@@ -1085,10 +1067,8 @@ Module EzCal_Sub
     ''' </summary>
     Private Sub EzCal_WriteText()
         Dim apt(2) As Double
-        Dim iPos1, iPos2 As Integer
         Dim bFlag0 As Boolean
-        Dim iscale As Double
-        Dim strTmp1, TmpStr2 As String
+        Dim TmpStr2 As String
 
         bFlag0 = False
         On Error Resume Next
@@ -1104,39 +1084,11 @@ Module EzCal_Sub
 
 
         If bFlag0 Then
-            iscale = Application.GetSystemVariable("textsize")
-            strTmp1 = ""
             If sEzCal_CalText <> "" Then
                 TmpStr2 = sEzCal_TextCont + "=" + sEzCal_CalText
             Else
                 TmpStr2 = sEzCal_TextCont
             End If
-
-            iPos2 = Len(TmpStr2)
-
-            For iPos1 = 1 To iPos2
-                Select Case Asc(Mid(TmpStr2, iPos1, 1))
-                    Case 13
-                        If strTmp1 <> "" Then
-                            If Application.GetSystemVariable("tilemode") = 0 And Application.GetSystemVariable("cvport") = 1 Then
-                            Else
-                            End If
-                            strTmp1 = ""
-                        End If
-                    Case 10
-                    Case 32
-                    Case Else
-                        strTmp1 = strTmp1 & Mid(TmpStr2, iPos1, 1)
-                End Select
-            Next iPos1
-
-            If strTmp1 <> "" Then
-                If Application.GetSystemVariable("tilemode") = 0 And Application.GetSystemVariable("cvport") = 1 Then
-                Else
-                End If
-                strTmp1 = ""
-            End If
-
 
             ' The point and text go through LASTPOINT and USERS5, set before the command is queued
             ' so both hold these values when it runs. The trailing space ends the command line
@@ -1159,9 +1111,7 @@ Module EzCal_Sub
         Dim Acol As AcadEntity
         Dim sSelReturn, strTmp1, TmpStr1 As String
         Dim iEntPos, iPos, iPos2 As Integer
-        Dim bSSLast As Boolean
 
-        bSSLast = True                                        '選取上一次選取物件
         For iEntPos = 0 To Thisdrawing.SelectionSets.Count - 1
             If Thisdrawing.SelectionSets.Item(iEntPos).Name = "ss1" Then
                 sSLast = Thisdrawing.SelectionSets.Item(iEntPos)
@@ -1170,18 +1120,16 @@ Module EzCal_Sub
             End If
         Next
 
-        If bSSLast Then sSLast = Thisdrawing.SelectionSets.Add("ss1")
+        sSLast = Thisdrawing.SelectionSets.Add("ss1")
         sSLast.Clear()
         sSLast.SelectOnScreen()
 
         sEzCal_SelectTextCont = ""
-        bSSLast = True
         For Each Acol In sSLast
             If Acol.ObjectName = "AcDbText" Or Acol.ObjectName = "AcDbMText" Or Acol.ObjectName = "AcDbRotatedDimension" Then
                 If Acol.ObjectName = "AcDbText" Or Acol.ObjectName = "AcDbMText" Then
                     sSelReturn = Acol.TextString
                 Else
-                    bSSLast = False
                     ' As in the area pickers, an override counts only when its leading number is
                     ' not zero, so <> or plain words give the measurement.
                     If Acol.TextOverride <> "" And Not (Val(Acol.TextOverride) = 0) Then
@@ -1303,8 +1251,6 @@ Module EzCal_Sub
                     ' it each entity gets its own line, which EzCal_UpDateText relies on.
                     If bEzCal_FoLWithLF Then
                         sEzCal_SelectTextCont = sEzCal_SelectTextCont & vbCrLf
-                    Else
-                        sEzCal_SelectTextCont = sEzCal_SelectTextCont
                     End If
                 End If
             End If

@@ -29,7 +29,7 @@ Module EzFileDir
                     sr.Close()
                     bgEzFile_ReadFile = sLinesAry
                 Finally
-                    If Not (sr Is Nothing) Then CType(sr, IDisposable).Dispose()
+                    If Not (sr Is Nothing) Then sr.Dispose()
                 End Try
             End If
         End If
@@ -84,10 +84,7 @@ Module EzFileDir
     ''' <param name="sFname"></param>
     ''' <param name="Lst"></param>
     Sub bgEzFile_WriteTxtFile(ByVal sFname As String, ByVal Lst As List(Of String))
-        Dim bReturn As Boolean = True
-        Dim fa As FileInfo
         Try
-            fa = New FileInfo(sFname)
             Dim tempStr As String
             ' False truncates or creates the file. Any error is shown in a message box and not
             ' rethrown, so the caller cannot tell whether the write succeeded.
@@ -100,7 +97,6 @@ Module EzFileDir
         Catch ex As Exception
             MsgBox(sFname & " 路徑無法製作檔案 !!")
         End Try
-        fa = Nothing
     End Sub
     ''' <summary>
     ''' 寫文字檔
@@ -108,10 +104,7 @@ Module EzFileDir
     ''' <param name="sFname"></param>
     ''' <param name="Lst"></param>
     Sub bgEzFile_AppendTxtFile(ByVal sFname As String, ByVal Lst As List(Of String))
-        Dim bReturn As Boolean = True
-        Dim fa As FileInfo
         Try
-            fa = New FileInfo(sFname)
             Dim tempStr As String
             ' True appends to the file, creating it if it is absent. Errors are only shown in a
             ' message box.
@@ -124,7 +117,6 @@ Module EzFileDir
         Catch ex As Exception
             MsgBox(sFname & " 路徑無法製作檔案 !!")
         End Try
-        fa = Nothing
     End Sub
     ''' <summary>
     ''' 刪除一個檔案
@@ -232,7 +224,6 @@ Module EzFileDir
     ''' <returns></returns>
     Function sgEzFile_CutFileExtName(ByVal sFname As String) As String
         Dim i As Integer = 1
-        Dim iAsc As Integer
         Dim iLen As Integer = Len(sFname)
         Dim sReturn As String = ""
 
@@ -240,7 +231,6 @@ Module EzFileDir
         ' gives "C:\dir\plan", "C:\a.b\file" is returned whole, "file." gives "file" and ".cfg"
         ' gives "".
         For i = iLen To 1 Step -1
-            iAsc = Asc(Mid(sFname, i, 1))
             If Asc(Mid(sFname, i, 1)) = 92 Or Asc(Mid(sFname, i, 1)) = 47 Then
                 sReturn = sFname
                 ' Setting i to 1 makes Next step to 0, which ends the loop.

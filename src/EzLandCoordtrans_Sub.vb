@@ -15,9 +15,7 @@ Module EzLandCoordtrans_Sub
         ' The dialog reopens after each drawing until it is cancelled.
         While i
             Dim forma As New EzLandCoordtrans
-            Dim sdr As Windows.Forms.DialogResult
-            sdr = forma.ShowDialog
-            If sdr = Windows.Forms.DialogResult.Cancel Then
+            If forma.ShowDialog = DialogResult.Cancel Then
                 i = False
             Else
                 If sEzLand_TextCont <> "" Then
@@ -91,7 +89,6 @@ Module EzLandCoordtrans_Sub
         Dim chkgethead As Boolean
         Dim nCoordBeginX, nCoordBeginY As Double
         Dim nCnt As Integer
-        Dim oPILine As AcadText
         Dim nTmp As Object
         Dim ArrayBegin(2), ArrayP2(2), nLast(2), nMid(2), ArrayTmp(2) As Double
         Dim chkLast As Boolean
@@ -171,7 +168,7 @@ Module EzLandCoordtrans_Sub
                     ' (25-5)/3 and (15-5)/3, which is (6.67, 3.33).
                     ArrayTmp(0) = (nCoordBeginX - nCoordX) / nC
                     ArrayTmp(1) = (nCoordBeginY - nCoordY) / nC
-                    oPILine = Thisdrawing.modelspace.AddText(strFr, ArrayTmp, TextSize)
+                    Thisdrawing.ModelSpace.AddText(strFr, ArrayTmp, TextSize)
                     ' Restart the sums with the current point, which is the first point of the new
                     ' parcel. nC becomes 1 just below.
                     nCoordBeginX = nCoordX
@@ -188,14 +185,14 @@ Module EzLandCoordtrans_Sub
                 ArrayBegin(0) = nCoordX
                 ArrayBegin(1) = nCoordY
                 ArrayBegin(2) = 0
-                oPILine = Thisdrawing.modelspace.AddText(strFirX, ArrayBegin, TextSize)
+                Thisdrawing.ModelSpace.AddText(strFirX, ArrayBegin, TextSize)
                 ' Labels stack downward 1.5 text heights apart: parcel number, point name, then
                 ' the raw "(X,Y)".
                 ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
-                oPILine = Thisdrawing.modelspace.AddText(strFirY, ArrayBegin, TextSize)
+                Thisdrawing.ModelSpace.AddText(strFirY, ArrayBegin, TextSize)
                 strTmpX = "(" & strSecX & "," & strSecY & ")"
                 ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
-                oPILine = Thisdrawing.modelspace.AddText(strTmpX, ArrayBegin, TextSize)
+                Thisdrawing.ModelSpace.AddText(strTmpX, ArrayBegin, TextSize)
                 chkgethead = False
                 ' The first point of a parcel is only remembered. Each later point is joined to
                 ' the one before it.
@@ -233,7 +230,7 @@ Module EzLandCoordtrans_Sub
             ' The final parcel's sums hold only its own points, so no subtraction is needed.
             ArrayTmp(0) = nCoordBeginX / nC
             ArrayTmp(1) = nCoordBeginY / nC
-            oPILine = Thisdrawing.modelspace.AddText(strFr, ArrayTmp, TextSize)
+            Thisdrawing.ModelSpace.AddText(strFr, ArrayTmp, TextSize)
         End If
 
     End Sub

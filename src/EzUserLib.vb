@@ -165,7 +165,7 @@ MOD_MODE:
     Private Sub LayerComboSetting()
 
         Dim intCountLayer As Integer
-        Dim oLayerNames As New List(Of String)
+        Dim oLayerNames As List(Of String)
 
         ' Clearing first means repeated calls, such as the one in main_sub, replace the list
         ' instead of adding duplicates.

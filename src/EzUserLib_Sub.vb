@@ -49,8 +49,7 @@ Module EzUserLib_Sub
         Dim GoLoop As Boolean = True
         Do While GoLoop
             Dim aFm2 As New EzUserLib()
-            Dim DialogResult As DialogResult = aFm2.ShowDialog()
-            If DialogResult = System.Windows.Forms.DialogResult.Cancel Then
+            If aFm2.ShowDialog() = DialogResult.Cancel Then
                 GoLoop = False
             Else
                 Select Case igFormSelNum
@@ -114,10 +113,8 @@ Module EzUserLib_Sub
         Dim MyBlock As AcadBlockReference
         Dim CatNum, i As Integer
         CatNum = igEzUserLibCurCatNum
-        Dim bNewSS As Boolean
         Dim InsertionPoint(2) As Double
 
-        bNewSS = True
         ' An existing "ssuserlib" set is deleted first, because Add fails on a name already in
         ' use. Setting i to Count stops the loop once it is found.
         For i = 0 To Thisdrawing.SelectionSets.Count - 1
@@ -128,16 +125,13 @@ Module EzUserLib_Sub
             End If
         Next i
 
-        If bNewSS Then
-            SS1 = Thisdrawing.SelectionSets.Add("ssuserlib")
-        End If
+        SS1 = Thisdrawing.SelectionSets.Add("ssuserlib")
         SS1.Clear()
 
         InsertionPoint(0) = 0
         InsertionPoint(1) = 0
         InsertionPoint(2) = 0
 
-        Dim varblock As Object = InsertionPoint
         Dim sDir, sWmf, sWmfFileName, sDwg, sDwgFileName As String
 
         If CatNum < 10 Then
@@ -157,8 +151,7 @@ Module EzUserLib_Sub
             sWmfFileName = sDir & sDwgFileName & CStr(i) & ".dwg"
 
             If bgEzFile_FileExist(sDwg) Then
-                MyBlock = CType(Thisdrawing.ModelSpace,
-                AcadModelSpace).InsertBlock(varblock, sDwg, 1.0, 1.0, 1.0, 0.0, Type.Missing)
+                MyBlock = Thisdrawing.ModelSpace.InsertBlock(InsertionPoint, sDwg, 1.0, 1.0, 1.0, 0.0, Type.Missing)
 
                 Thisdrawing.Application.ZoomExtents()
                 Thisdrawing.Regen(AcRegenType.acActiveViewport)
@@ -166,7 +159,7 @@ Module EzUserLib_Sub
                 ' The image is exported from every entity in the drawing, not just the inserted
                 ' block. Anything already drawn appears in the thumbnail.
                 SS1.Clear()
-                CType(SS1, AcadSelectionSet).Select(Autodesk.AutoCAD.Interop.Common.AcSelect.acSelectionSetAll)
+                SS1.Select(AcSelect.acSelectionSetAll)
 
                 If SS1.Count > 0 Then
                     Thisdrawing.Export(sWmf, "wmf", SS1)
@@ -176,8 +169,6 @@ Module EzUserLib_Sub
                 ' file is then copied over any existing entry of the same name.
                 MyBlock.Delete()
                 bgEzFile_CopyFile(sDwg, sWmfFileName, True)
-
-            Else
             End If
 
         Next i
@@ -189,7 +180,6 @@ Module EzUserLib_Sub
         Dim SS1 As AcadSelectionSet
         Dim angent As AcadEntity
         Dim i As Integer
-        Dim bNewSS As Boolean
 
         Dim varPoint As Object
         Dim MaxP(2), BasePoint(2) As Double
@@ -198,7 +188,6 @@ Module EzUserLib_Sub
         MaxP(1) = 0
         MaxP(2) = 0
 
-        bNewSS = True
         For i = 0 To Thisdrawing.SelectionSets.Count - 1
             If Thisdrawing.SelectionSets.Item(i).Name = "ssuserlib" Then
                 SS1 = Thisdrawing.SelectionSets.Item(i)
@@ -207,7 +196,7 @@ Module EzUserLib_Sub
             End If
         Next i
 
-        If bNewSS Then SS1 = Thisdrawing.SelectionSets.Add("ssuserlib")
+        SS1 = Thisdrawing.SelectionSets.Add("ssuserlib")
         SS1.Clear()
 
         ' **** ßO¿s user block
@@ -268,7 +257,7 @@ Module EzUserLib_Sub
     ''' extra lines are ignored, and missing ones stay empty.
     ''' </summary>
     Sub EzUserLib_ReadCatName()
-        Dim dbBoxList As New System.Collections.Generic.List(Of String)
+        Dim dbBoxList As System.Collections.Generic.List(Of String)
         dbBoxList = bgEzFile_ReadTxtFile(sgEzDataBasePath & "\ezuserlibcat.txt")
 
         For i As Integer = 1 To igEzUserLibMaxCatNum
