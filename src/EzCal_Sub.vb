@@ -143,7 +143,7 @@ Module EzCal_Sub
     ''' </summary>
     Public Function EzCal_StrToVal(ByVal S1 As String) As Double
         Dim S2 As String
-        Dim bHvBraket As Boolean
+        Dim bChkFail As Boolean
         Dim iPos, iLen, j1, j2, i1 As Integer
 
         S2 = ""
@@ -155,18 +155,18 @@ Module EzCal_Sub
 
         ' Chk1 to Chk4 each return True on a problem, and each runs only while all earlier ones
         ' passed.
-        bHvBraket = EzCal_Chk1(S1)
-        If bHvBraket = False Then
-            bHvBraket = EzCal_Chk2(S1)
+        bChkFail = EzCal_Chk1(S1)
+        If bChkFail = False Then
+            bChkFail = EzCal_Chk2(S1)
         End If
-        If bHvBraket = False Then
-            bHvBraket = EzCal_Chk3(S1)
+        If bChkFail = False Then
+            bChkFail = EzCal_Chk3(S1)
         End If
-        If bHvBraket = False Then
-            bHvBraket = EzCal_Chk4(S1)
+        If bChkFail = False Then
+            bChkFail = EzCal_Chk4(S1)
         End If
 
-        If bHvBraket = False Then
+        If bChkFail = False Then
             Dim Lp As Boolean
             Dim strTmp1 As String
 
@@ -1003,7 +1003,7 @@ Module EzCal_Sub
     Private Sub EzCal_UpDateText()
 
         Dim i1 As Integer
-        Dim bFlag7 As Boolean
+        Dim bFound As Boolean
         Dim Acol As AcadEntity
         Dim iPos2, iPos3 As Integer
         Dim strTmp1 As String
@@ -1015,14 +1015,14 @@ Module EzCal_Sub
                 iPos2 = iPos2 + 1
                 strTmp1 = ""
                 iPos3 = 0
-                bFlag7 = False
+                bFound = False
 
                 For i1 = 1 To Len(sEzCal_TextCont)
                     If Mid(sEzCal_TextCont, i1, 1) = vbCr Then
                         iPos3 = iPos3 + 1
                         If iPos3 = iPos2 Then
                             i1 = Len(sEzCal_TextCont)
-                            bFlag7 = True
+                            bFound = True
                         Else
                             strTmp1 = ""
                         End If
@@ -1035,14 +1035,14 @@ Module EzCal_Sub
                 Next i1
 
                 ' The last line needs no trailing CR and is counted here.
-                If bFlag7 = False And strTmp1 <> "" Then
+                If bFound = False And strTmp1 <> "" Then
                     iPos3 = iPos3 + 1
                     If iPos2 = iPos3 Then
-                        bFlag7 = True
+                        bFound = True
                     End If
                 End If
 
-                If bFlag7 And strTmp1 <> "" Then
+                If bFound And strTmp1 <> "" Then
                     ' Text gets the whole line. A dimension with an override gets the line as its
                     ' override, otherwise its measurement is set to the line's leading number.
                     If Acol.ObjectName = "AcDbText" Or Acol.ObjectName = "AcDbMText" Then
@@ -1067,23 +1067,23 @@ Module EzCal_Sub
     ''' </summary>
     Private Sub EzCal_WriteText()
         Dim apt(2) As Double
-        Dim bFlag0 As Boolean
+        Dim bPicked As Boolean
         Dim TmpStr2 As String
 
-        bFlag0 = False
+        bPicked = False
         On Error Resume Next
         Dim pt = Thisdrawing.Utility.GetPoint(, "\n字串位置 ??")
         ' A cancelled or failed pick leaves pt without a point array, since errors are skipped
         ' above, and then nothing is written.
         If TypeName(pt) = "Double()" Then
-            bFlag0 = True
+            bPicked = True
             apt = pt
         Else
-            bFlag0 = False
+            bPicked = False
         End If
 
 
-        If bFlag0 Then
+        If bPicked Then
             If sEzCal_CalText <> "" Then
                 TmpStr2 = sEzCal_TextCont + "=" + sEzCal_CalText
             Else

@@ -7,83 +7,83 @@ Module EzIni
     '的檔案,解析出 "變數=值." 把變數指定給對應的程式變數
 Public Sub EzIni_Start()
 Dim AcadObj As AcadPreferences 'VB.Net 使用此行
-Dim bb As String
-Dim N As Integer
+Dim sSupportPath As String
+Dim iLen As Integer
 AcadObj = Autodesk.AutoCAD.ApplicationServices.Application.Preferences ' Get acad Object
 
-bb = AcadObj.Files.SupportPath
-N = Len(bb)
-Dim b As Boolean  'DIM Boolean 變數開關,初定值 False = 解析網路路徑 True = 解析本機路徑
-b = False
+sSupportPath = AcadObj.Files.SupportPath
+iLen = Len(sSupportPath)
+Dim bFound As Boolean  'DIM Boolean 變數開關,初定值 False = 解析網路路徑 True = 解析本機路徑
+bFound = False
 Dim k As Integer
-Dim c As String = "" '每解析一段地址串 初定為空
+Dim sDir As String = "" '每解析一段地址串 初定為空
 ' Cleared first so that sEzApr stays empty if no ez.ini is found or the file sets no path.
 sEzApr = ""'清為 ""
 
-    For k = 1 To N   '以SupportPath 為長度比對次數
-        If b = False Then 'b=用來辨識是否已找到EZ.INI 存在的目錄
-            If Mid(bb, k, 1) = ";" Then '以 ";" 為路徑分隔符
+    For k = 1 To iLen   '以SupportPath 為長度比對次數
+        If bFound = False Then 'bFound=用來辨識是否已找到EZ.INI 存在的目錄
+            If Mid(sSupportPath, k, 1) = ";" Then '以 ";" 為路徑分隔符
                 '每找到一目錄先判斷是否有EZ.INI檔案
-                If c <> "" Then 'If 辨識符前顯示 "" 則是空值或重複分隔符則不判斷ez.ini檔存在 bool可以保留原值
-                    b = EzIni_Start_FindIniFile(c)
-                    If b = True Then
-                        ' Setting k to N makes Next step past N, so the loop ends at once.
-                        k = N '盡快結束
+                If sDir <> "" Then 'If 辨識符前顯示 "" 則是空值或重複分隔符則不判斷ez.ini檔存在 bool可以保留原值
+                    bFound = EzIni_Start_FindIniFile(sDir)
+                    If bFound = True Then
+                        ' Setting k to iLen makes Next step past it, so the loop ends at once.
+                        k = iLen '盡快結束
                     End If
                 End If
                 ' Reset on every ";" so empty segments from ";;" are skipped, and after a find the
                 ' check below the loop does not search again.
-                c = ""
+                sDir = ""
             Else '未出現辨識符,持續串文字
-                c = c + Mid(bb, k, 1)
+                sDir = sDir + Mid(sSupportPath, k, 1)
             End If
         End If
     Next
         ' The last folder has no trailing ";", so it is only tried here.
-        If c <> "" And b = False Then b = EzIni_Start_FindIniFile(c)  '尚找不到時再判斷最後一段路徑
+        If sDir <> "" And bFound = False Then bFound = EzIni_Start_FindIniFile(sDir)  '尚找不到時再判斷最後一段路徑
 End Sub
 Private Function EzIni_Start_FindIniFile(sPath As String) As Boolean
 Const IniFileName = "ez.ini"
-Dim xLen, j, k As Integer
-Dim tmp1, tmp2 As String
-Dim TempString As String
-Dim IniFileStr() As String
-Dim bb As Object
-Dim b As Boolean
-Dim TempPath As String
-TempPath = sPath & "\" & IniFileName
+Dim iLen, j, k As Integer
+Dim sKey, sValue As String
+Dim sLine As String
+Dim sLines() As String
+Dim vLines As Object
+Dim bEqu As Boolean
+Dim sIniPath As String
+sIniPath = sPath & "\" & IniFileName
 ' Returns True whenever the file exists, even if reading gives Nothing, so the search stops at
 ' this folder.
-If bgEzFile_FileExist(TempPath) = True Then
-    bb = bgEzFile_ReadFile(TempPath)
-    If TypeName(bb) = "Nothing" Then
+If bgEzFile_FileExist(sIniPath) = True Then
+    vLines = bgEzFile_ReadFile(sIniPath)
+    If TypeName(vLines) = "Nothing" Then
     Else
-        IniFileStr = bb
-        For j = 0 To IniFileStr.Length - 1
-            TempString = Trim(IniFileStr(j))
+        sLines = vLines
+        For j = 0 To sLines.Length - 1
+            sLine = Trim(sLines(j))
             ' "#" marks a comment only as the first character after Trim.
-            If Len(TempString) = 0 Or Mid(TempString, 1, 1) = "#" Then
+            If Len(sLine) = 0 Or Mid(sLine, 1, 1) = "#" Then
                 '第一碼 = "#" 忽略列
             Else
-                xLen = Len(TempString)
-                tmp1 = ""
-                tmp2 = ""
-                b = False
-                For k = 1 To xLen
+                iLen = Len(sLine)
+                sKey = ""
+                sValue = ""
+                bEqu = False
+                For k = 1 To iLen
                     ' Every "=" is dropped: "a=b=c" gives key "a" and value "bc". A line without
                     ' "=" gives an empty value. Neither side is trimmed, so "network = 1" gives
                     ' the key "network ".
-                    If Mid(TempString, k, 1) = "=" Then  ' = 變數與值分隔符
-                        b = True
+                    If Mid(sLine, k, 1) = "=" Then  ' = 變數與值分隔符
+                        bEqu = True
                     Else
-                        If b = True Then
-                            tmp2 = tmp2 + Mid(TempString, k, 1) '等號後的所有值
+                        If bEqu = True Then
+                            sValue = sValue + Mid(sLine, k, 1) '等號後的所有值
                         Else
-                            tmp1 = tmp1 + Mid(TempString, k, 1) '等號前為變數
+                            sKey = sKey + Mid(sLine, k, 1) '等號前為變數
                         End If
                     End If
                 Next
-                EzIni_Start_FindIniFile_ChkVal(tmp1, tmp2)
+                EzIni_Start_FindIniFile_ChkVal(sKey, sValue)
             End If
         Next
     End If

@@ -10,13 +10,13 @@ Module EzLandCoordtrans_Sub
 
 
         sEzLand_TextCont = ""
-        Dim i As Boolean
-        i = True
+        Dim bLoop As Boolean
+        bLoop = True
         ' The dialog reopens after each drawing until it is cancelled.
-        While i
-            Dim forma As New EzLandCoordtrans
-            If forma.ShowDialog = DialogResult.Cancel Then
-                i = False
+        While bLoop
+            Dim aFm As New EzLandCoordtrans
+            If aFm.ShowDialog = DialogResult.Cancel Then
+                bLoop = False
             Else
                 If sEzLand_TextCont <> "" Then
                     Dim strTmp As String
@@ -27,7 +27,7 @@ Module EzLandCoordtrans_Sub
                     End If
                 End If
             End If
-            forma.Dispose()
+            aFm.Dispose()
         End While
 
         Thisdrawing = Nothing
@@ -83,14 +83,14 @@ Module EzLandCoordtrans_Sub
 
         Dim i, MU2, nC, nLastNC As Integer
         Dim TextSize As Double
-        Dim strTmp, strFr, strTmpX As String
-        Dim strFirX, strFirY, strSecX, strSecY As String
+        Dim strTmp, strCurParcel, strTmpX As String
+        Dim strParcel, strPoint, strX, strY As String
         Dim nCoordX, nCoordY As Double
         Dim chkgethead As Boolean
-        Dim nCoordBeginX, nCoordBeginY As Double
+        Dim nCoordSumX, nCoordSumY As Double
         Dim nCnt As Integer
         Dim nTmp As Object
-        Dim ArrayBegin(2), ArrayP2(2), nLast(2), nMid(2), ArrayTmp(2) As Double
+        Dim ArrayBegin(2), ArrayP2(2), nFirst(2), nPrev(2), ArrayTmp(2) As Double
         Dim chkLast As Boolean
 
         ' USERI2 selects the coordinate multiplier: 1 gives 100, 2 gives 1000, 3 gives 1, and
@@ -112,14 +112,14 @@ Module EzLandCoordtrans_Sub
         nLastNC = 0
         strTmp = ""
         chkLast = True
-        strFr = ""
-        nCoordBeginX = 0
-        nCoordBeginY = 0
+        strCurParcel = ""
+        nCoordSumX = 0
+        nCoordSumY = 0
         nC = 0
-        strFirX = ""
-        strFirY = ""
-        strSecX = ""
-        strSecY = ""
+        strParcel = ""
+        strPoint = ""
+        strX = ""
+        strY = ""
         For i = 1 To nCnt
 
             If Asc(Mid(sS1, i, 1)) = 13 Then
@@ -131,24 +131,24 @@ Module EzLandCoordtrans_Sub
                     nLastNC = nLastNC + 1
                     Select Case nLastNC
                         Case 1
-                            strFirX = strTmp
-                            If strFr = "" Then
-                                strFr = strTmp
+                            strParcel = strTmp
+                            If strCurParcel = "" Then
+                                strCurParcel = strTmp
                             End If
                         Case 2
-                            strFirY = strTmp
+                            strPoint = strTmp
                         Case 3
                             ' Only the drawn position is scaled. For example, 12.34 with USERI2=1
                             ' is placed at 1234, while the label keeps "12.34".
                             nCoordX = Val(strTmp) * MU2
-                            strSecX = strTmp
-                            nCoordBeginX = nCoordBeginX + nCoordX
+                            strX = strTmp
+                            nCoordSumX = nCoordSumX + nCoordX
                     End Select
                     strTmp = ""
                 Case 13
                     nCoordY = Val(strTmp) * MU2
-                    strSecY = strTmp
-                    nCoordBeginY = nCoordBeginY + nCoordY
+                    strY = strTmp
+                    nCoordSumY = nCoordSumY + nCoordY
                     chkgethead = True
                     strTmp = ""
                     nLastNC = 0
@@ -159,25 +159,25 @@ Module EzLandCoordtrans_Sub
             End Select
 
             ' The fields are never cleared, so after the first record this fires on every CR.
-            If chkgethead = True And Len(strFirX) > 0 And Len(strFirY) > 0 And Len(strSecX) > 0 And Len(strSecY) > 0 Then
+            If chkgethead = True And Len(strParcel) > 0 And Len(strPoint) > 0 And Len(strX) > 0 And Len(strY) > 0 Then
 
-                If strFr <> strFirX Then
+                If strCurParcel <> strParcel Then
                     ' A new parcel number closes the previous parcel. The sums already include the
                     ' current point, so it is subtracted before dividing by the previous parcel's
                     ' count. For example, (0,0), (10,0) and (10,10), followed by (5,5), gives
                     ' (25-5)/3 and (15-5)/3, which is (6.67, 3.33).
-                    ArrayTmp(0) = (nCoordBeginX - nCoordX) / nC
-                    ArrayTmp(1) = (nCoordBeginY - nCoordY) / nC
-                    Thisdrawing.ModelSpace.AddText(strFr, ArrayTmp, TextSize)
+                    ArrayTmp(0) = (nCoordSumX - nCoordX) / nC
+                    ArrayTmp(1) = (nCoordSumY - nCoordY) / nC
+                    Thisdrawing.ModelSpace.AddText(strCurParcel, ArrayTmp, TextSize)
                     ' Restart the sums with the current point, which is the first point of the new
                     ' parcel. nC becomes 1 just below.
-                    nCoordBeginX = nCoordX
-                    nCoordBeginY = nCoordY
-                    ' Join the previous parcel's last point (nMid) back to its first point (nLast)
+                    nCoordSumX = nCoordX
+                    nCoordSumY = nCoordY
+                    ' Join the previous parcel's last point (nPrev) back to its first point (nFirst)
                     ' to close its boundary.
-                    gEz_NewLine(nMid, nLast, 0, "", "")
+                    gEz_NewLine(nPrev, nFirst, 0, "", "")
                     chkLast = True
-                    strFr = strFirX
+                    strCurParcel = strParcel
                     nC = 0
                 End If
 
@@ -185,24 +185,24 @@ Module EzLandCoordtrans_Sub
                 ArrayBegin(0) = nCoordX
                 ArrayBegin(1) = nCoordY
                 ArrayBegin(2) = 0
-                Thisdrawing.ModelSpace.AddText(strFirX, ArrayBegin, TextSize)
+                Thisdrawing.ModelSpace.AddText(strParcel, ArrayBegin, TextSize)
                 ' Labels stack downward 1.5 text heights apart: parcel number, point name, then
                 ' the raw "(X,Y)".
                 ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
-                Thisdrawing.ModelSpace.AddText(strFirY, ArrayBegin, TextSize)
-                strTmpX = "(" & strSecX & "," & strSecY & ")"
+                Thisdrawing.ModelSpace.AddText(strPoint, ArrayBegin, TextSize)
+                strTmpX = "(" & strX & "," & strY & ")"
                 ArrayBegin(1) = ArrayBegin(1) - TextSize * 1.5
                 Thisdrawing.ModelSpace.AddText(strTmpX, ArrayBegin, TextSize)
                 chkgethead = False
                 ' The first point of a parcel is only remembered. Each later point is joined to
                 ' the one before it.
                 If chkLast = True Then
-                    nMid(0) = nCoordX
-                    nMid(1) = nCoordY
-                    nMid(2) = 0
-                    nLast(0) = nCoordX
-                    nLast(1) = nCoordY
-                    nLast(2) = 0
+                    nPrev(0) = nCoordX
+                    nPrev(1) = nCoordY
+                    nPrev(2) = 0
+                    nFirst(0) = nCoordX
+                    nFirst(1) = nCoordY
+                    nFirst(2) = 0
                     ArrayTmp(0) = nCoordX
                     ArrayTmp(1) = nCoordY
                     ArrayTmp(2) = 0
@@ -211,10 +211,10 @@ Module EzLandCoordtrans_Sub
                     ArrayP2(0) = nCoordX
                     ArrayP2(1) = nCoordY
                     ArrayP2(2) = 0
-                    gEz_NewLine(nMid, ArrayP2, 0, "", "")
-                    nMid(0) = nCoordX
-                    nMid(1) = nCoordY
-                    nMid(2) = 0
+                    gEz_NewLine(nPrev, ArrayP2, 0, "", "")
+                    nPrev(0) = nCoordX
+                    nPrev(1) = nCoordY
+                    nPrev(2) = 0
                     ArrayTmp(0) = (ArrayTmp(0) + nCoordX) / 2
                     ArrayTmp(1) = (ArrayTmp(1) + nCoordY) / 2
                 End If
@@ -224,13 +224,13 @@ Module EzLandCoordtrans_Sub
         Next
 
         ' Every kept record ends with a CR, so the loop has already drawn the last point.
-        If Len(strFirX) > 0 And Len(strFirY) > 0 And Len(strSecX) > 0 And Len(strSecY) > 0 Then
+        If Len(strParcel) > 0 And Len(strPoint) > 0 And Len(strX) > 0 And Len(strY) > 0 Then
             ' Close the final parcel back to its first point.
-            gEz_NewLine(nMid, nLast, 0, "", "")
+            gEz_NewLine(nPrev, nFirst, 0, "", "")
             ' The final parcel's sums hold only its own points, so no subtraction is needed.
-            ArrayTmp(0) = nCoordBeginX / nC
-            ArrayTmp(1) = nCoordBeginY / nC
-            Thisdrawing.ModelSpace.AddText(strFr, ArrayTmp, TextSize)
+            ArrayTmp(0) = nCoordSumX / nC
+            ArrayTmp(1) = nCoordSumY / nC
+            Thisdrawing.ModelSpace.AddText(strCurParcel, ArrayTmp, TextSize)
         End If
 
     End Sub

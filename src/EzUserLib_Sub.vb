@@ -48,8 +48,8 @@ Module EzUserLib_Sub
 
         Dim GoLoop As Boolean = True
         Do While GoLoop
-            Dim aFm2 As New EzUserLib()
-            If aFm2.ShowDialog() = DialogResult.Cancel Then
+            Dim aFm As New EzUserLib()
+            If aFm.ShowDialog() = DialogResult.Cancel Then
                 GoLoop = False
             Else
                 Select Case igFormSelNum
@@ -63,7 +63,7 @@ Module EzUserLib_Sub
                         EzUserLib_InsBlock()
                 End Select
             End If
-            aFm2.Dispose()
+            aFm.Dispose()
         Loop
 
         Thisdrawing = Nothing
@@ -72,18 +72,18 @@ Module EzUserLib_Sub
 
     Private Sub EzUserLib_InsBlock()
         Dim GoLoop As Boolean
-        Dim DicPath As String
+        Dim DwgPath As String
 
         ' Categories below 10 are padded to two digits. Category 3, page 2, slot 5 gives
         ' usrlib03\ezu03-55.dwg, and category 12 gives usrlib12\ezu12-55.dwg.
         If igEzUserLibCurCatNum < 10 Then
-            DicPath = sgEzUserLibPath & "\usrlib0" & CStr(igEzUserLibCurCatNum) & "\ezu0" & CStr(igEzUserLibCurCatNum) _
+            DwgPath = sgEzUserLibPath & "\usrlib0" & CStr(igEzUserLibCurCatNum) & "\ezu0" & CStr(igEzUserLibCurCatNum) _
                 & "-" & CStr((igEzUserLibCurPage - 1) * iImageFunNum + igEzUserLibImage_Click_Now)
         Else
-            DicPath = sgEzUserLibPath & "\usrlib" & CStr(igEzUserLibCurCatNum) & "\ezu" & CStr(igEzUserLibCurCatNum) _
+            DwgPath = sgEzUserLibPath & "\usrlib" & CStr(igEzUserLibCurCatNum) & "\ezu" & CStr(igEzUserLibCurCatNum) _
                 & "-" & CStr((igEzUserLibCurPage - 1) * iImageFunNum + igEzUserLibImage_Click_Now)
         End If
-        DicPath = DicPath & ".dwg"
+        DwgPath = DwgPath & ".dwg"
 
         GoLoop = True
         Dim Center As Point3d
@@ -100,7 +100,7 @@ Module EzUserLib_Sub
             If GoLoop = True Then
                 Center = New Point3d(PickPoint(0), PickPoint(1), PickPoint(2))
 
-                EzDrawObj.gEz_NewBlockFromFile(DicPath, Center, igEzUserLibInsSca, 0, sgEzUserLibInsLayer)
+                EzDrawObj.gEz_NewBlockFromFile(DwgPath, Center, igEzUserLibInsSca, 0, sgEzUserLibInsLayer)
             End If
 
         Loop
@@ -132,14 +132,14 @@ Module EzUserLib_Sub
         InsertionPoint(1) = 0
         InsertionPoint(2) = 0
 
-        Dim sDir, sWmf, sWmfFileName, sDwg, sDwgFileName As String
+        Dim sDir, sWmf, sEntryDwg, sDwg, sEntryPrefix As String
 
         If CatNum < 10 Then
             sDir = sgEzUserLibPath & "\usrlib0" & CStr(CatNum)
-            sDwgFileName = "\ezu0" & CStr(CatNum) & "-"
+            sEntryPrefix = "\ezu0" & CStr(CatNum) & "-"
         Else
             sDir = sgEzUserLibPath & "\usrlib" & CStr(CatNum)
-            sDwgFileName = "\ezu" & CStr(CatNum) & "-"
+            sEntryPrefix = "\ezu" & CStr(CatNum) & "-"
         End If
 
         ' Files named 1.dwg to 1000.dwg in the category folder are read. Numbers with no file are
@@ -147,8 +147,8 @@ Module EzUserLib_Sub
         For i = 1 To 1000
 
             sDwg = sDir & "\" & CStr(i) & ".dwg"
-            sWmf = sDir & sDwgFileName & CStr(i)
-            sWmfFileName = sDir & sDwgFileName & CStr(i) & ".dwg"
+            sWmf = sDir & sEntryPrefix & CStr(i)
+            sEntryDwg = sDir & sEntryPrefix & CStr(i) & ".dwg"
 
             If bgEzFile_FileExist(sDwg) Then
                 MyBlock = Thisdrawing.ModelSpace.InsertBlock(InsertionPoint, sDwg, 1.0, 1.0, 1.0, 0.0, Type.Missing)
@@ -168,7 +168,7 @@ Module EzUserLib_Sub
                 ' The reference is removed so the next file is exported on its own. The source
                 ' file is then copied over any existing entry of the same name.
                 MyBlock.Delete()
-                bgEzFile_CopyFile(sDwg, sWmfFileName, True)
+                bgEzFile_CopyFile(sDwg, sEntryDwg, True)
             End If
 
         Next i
@@ -178,15 +178,15 @@ Module EzUserLib_Sub
         ' ************* ≈Ò¶Len, ®îΩ√ßJDATABASE
 
         Dim SS1 As AcadSelectionSet
-        Dim angent As AcadEntity
+        Dim Ent As AcadEntity
         Dim i As Integer
 
         Dim varPoint As Object
-        Dim MaxP(2), BasePoint(2) As Double
+        Dim Origin(2), BasePoint(2) As Double
 
-        MaxP(0) = 0
-        MaxP(1) = 0
-        MaxP(2) = 0
+        Origin(0) = 0
+        Origin(1) = 0
+        Origin(2) = 0
 
         For i = 0 To Thisdrawing.SelectionSets.Count - 1
             If Thisdrawing.SelectionSets.Item(i).Name = "ssuserlib" Then
@@ -236,14 +236,14 @@ Module EzUserLib_Sub
 
         ' The selection is moved so the base point lands on the origin, which makes the origin the
         ' written block's insertion point. The second move restores the drawing.
-        For Each angent In SS1
-            angent.Move(BasePoint, MaxP)
+        For Each Ent In SS1
+            Ent.Move(BasePoint, Origin)
         Next
 
         Thisdrawing.Wblock(imgpath & ".dwg", SS1)
 
-        For Each angent In SS1
-            angent.Move(MaxP, BasePoint)
+        For Each Ent In SS1
+            Ent.Move(Origin, BasePoint)
         Next
         ' Errors are skipped above so that the drawing is restored; a failed write is shown here.
         If Err.Number <> 0 Then MsgBox(imgpath & " 路徑無法製作檔案 !!")
@@ -257,39 +257,39 @@ Module EzUserLib_Sub
     ''' extra lines are ignored, and missing ones stay empty.
     ''' </summary>
     Sub EzUserLib_ReadCatName()
-        Dim dbBoxList As System.Collections.Generic.List(Of String)
-        dbBoxList = bgEzFile_ReadTxtFile(sgEzDataBasePath & "\ezuserlibcat.txt")
+        Dim sLines As System.Collections.Generic.List(Of String)
+        sLines = bgEzFile_ReadTxtFile(sgEzDataBasePath & "\ezuserlibcat.txt")
 
         For i As Integer = 1 To igEzUserLibMaxCatNum
             sgEzUserLibCatName(i) = ""
         Next
-        Dim temp_value As String
+        Dim sLine As String
 
-        Dim aa As Integer = 0
-        For Each temp_value In dbBoxList
-            If Mid(temp_value, 1, 1) = "#" Then
+        Dim iCat As Integer = 0
+        For Each sLine In sLines
+            If Mid(sLine, 1, 1) = "#" Then
             Else
-                aa = aa + 1
-                If aa < igEzUserLibMaxCatNum + 1 Then
-                    sgEzUserLibCatName(aa) = temp_value
+                iCat = iCat + 1
+                If iCat < igEzUserLibMaxCatNum + 1 Then
+                    sgEzUserLibCatName(iCat) = sLine
                 End If
             End If
-        Next temp_value
+        Next sLine
 
-        dbBoxList = Nothing
+        sLines = Nothing
     End Sub
 
     ''' <summary>
     ''' This always writes 40 lines in category order, including empty names.
     ''' </summary>
     Sub EzUserLib_WriteCatName()
-        Dim dbBoxList As New System.Collections.Generic.List(Of String)
+        Dim sLines As New System.Collections.Generic.List(Of String)
         For i As Integer = 1 To igEzUserLibMaxCatNum
-            dbBoxList.Add(sgEzUserLibCatName(i))
+            sLines.Add(sgEzUserLibCatName(i))
         Next
 
-        bgEzFile_WriteTxtFile(sgEzDataBasePath & "\ezuserlibcat.txt", dbBoxList)
+        bgEzFile_WriteTxtFile(sgEzDataBasePath & "\ezuserlibcat.txt", sLines)
 
-        dbBoxList = Nothing
+        sLines = Nothing
     End Sub
 End Module

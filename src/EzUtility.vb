@@ -156,7 +156,7 @@ Module EzUtility
         '功能:取得图档中所有图层的Name属性
         '引数:iCaseSta => 字符项处理: 0->正常,1->大写,2->小写;iSortSta => 排序方式: 0->正常;1->升序;2->降序
         '返回:List(Of String)->所有图层名称(不对图层名做任何过滤)
-        Dim zz As New List(Of String)
+        Dim LayerNames As New List(Of String)
         Dim acDoc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim acCurDb As Database = acDoc.Database
         Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
@@ -167,23 +167,23 @@ Module EzUtility
                 acLayerTblRec = acTrans.GetObject(acObjId, OpenMode.ForRead)
                 Select Case iCaseSta
                     Case 0
-                        zz.Add(acLayerTblRec.Name)
+                        LayerNames.Add(acLayerTblRec.Name)
                     Case 1
-                        zz.Add(UCase(acLayerTblRec.Name))
+                        LayerNames.Add(UCase(acLayerTblRec.Name))
                     Case 2
-                        zz.Add(LCase(acLayerTblRec.Name))
+                        LayerNames.Add(LCase(acLayerTblRec.Name))
                     Case Else
-                        zz.Add(acLayerTblRec.Name)
+                        LayerNames.Add(acLayerTblRec.Name)
                 End Select
             Next
             acTrans.Dispose()
         End Using
-        If iSortSta = 1 Then zz.Sort()
+        If iSortSta = 1 Then LayerNames.Sort()
         If iSortSta = 2 Then
             ' Descending order comes from an ascending sort followed by a reversal.
-            zz.Sort()
-            zz.Reverse()
+            LayerNames.Sort()
+            LayerNames.Reverse()
         End If
-        Return zz
+        Return LayerNames
     End Function
 End Module
