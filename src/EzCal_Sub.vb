@@ -919,7 +919,7 @@ Module EzCal_Sub
             End If
             If (Acol.ObjectName = "AcDbText") Or (Acol.ObjectName = "AcDbMText") Then
                 iEntPos = iEntPos + 1
-                dSaveTextValue = Val(Acol.textstring)
+                dSaveTextValue = Val(Acol.TextString)
                 strTmpD1 = dSaveTextValue.ToString
 
                 If iEntPos = 1 Then
@@ -956,7 +956,7 @@ Module EzCal_Sub
                 End If
                 If (Acol.ObjectName = "AcDbText") Or (Acol.ObjectName = "AcDbMText") Then
                     iEntPos = iEntPos + 1
-                    dSaveTextValue = Val(Acol.textstring)
+                    dSaveTextValue = Val(Acol.TextString)
                     strTmpD1 = dSaveTextValue.ToString
 
                     If iEntPos = 1 Then
